@@ -1,0 +1,36 @@
+Namespace ComplexComponents
+''' <summary>
+''' Hidden older tangent component. The base class reads and validates the input, so
+''' PerformOperation only sees valid complex numbers.
+''' </summary>
+Public Class Component_Tan_OBSOLETE
+    Inherits AbstractComplexFunction
+
+    Public Sub New()
+        MyBase.New("Tangent", "Tan", "Compute the tangent of a complex angle.", "Complex", "Trig")
+    End Sub
+
+    Protected Overrides Function PerformOperation(ByVal x As Grasshopper.Kernel.Types.Complex) As Grasshopper.Kernel.Types.Complex
+        Return x.Tan
+    End Function
+
+    Public Overrides ReadOnly Property Exposure() As Grasshopper.Kernel.GH_Exposure
+        Get
+            Return Grasshopper.Kernel.GH_Exposure.hidden
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property Icon() As System.Drawing.Bitmap
+        Get
+            Return Nothing
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property ComponentGuid() As System.Guid
+        Get
+            ' Saved files refer to this component by its GUID, so it must not change.
+            Return New Guid("{0BC93049-E1A7-44b5-8068-C7DDC85A9F46}")
+        End Get
+    End Property
+End Class
+End Namespace

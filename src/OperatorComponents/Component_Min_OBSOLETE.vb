@@ -1,0 +1,54 @@
+Imports System
+Imports System.Linq
+Imports Grasshopper.Kernel
+Imports Grasshopper.Kernel.Types
+
+Namespace OperatorComponents
+    ''' <summary>
+    ''' Hidden minimum operator, kept for loading old documents. It sits under Util rather than
+    ''' Operators.
+    ''' </summary>
+    Public Class Component_Min_OBSOLETE
+        Inherits OperatorComponents.Component_AbstractOperator
+
+        Public Sub New()
+            MyBase.New("Minimum", "Min", _
+                       "Find the lower of two numbers", _
+                       "Scalar", _
+                       "Util")
+        End Sub
+
+        Protected Overrides Function PerformOperation(A As Double, B As Double) As Double
+            ' Math.Min returns NaN when either value is NaN. With A=-2 and B=5 the result is -2.
+            Return Math.Min(A, B)
+        End Function
+
+        Public Overrides ReadOnly Property Exposure As GH_Exposure
+            Get
+                Return GH_Exposure.hidden
+            End Get
+        End Property
+
+        ''' <summary>Provides an Icon for every component that will be visible in the User Interface.
+        ''' Icons need to be 24x24 pixels.
+        ''' </summary>
+        Protected Overrides ReadOnly Property Icon As System.Drawing.Bitmap
+            Get
+                Return My.Resources.Minimum_24x24
+            End Get
+        End Property
+
+        ''' <summary>Each component must have a unique Guid to identify it. 
+        ''' It is vital this Guid doesn't change otherwise old ghx files 
+        ''' that use the old ID will partially fail during loading.
+        ''' </summary>
+        Public Overrides ReadOnly Property ComponentGuid As Guid
+            Get
+                Return New Guid("{532B722D-9368-42ee-B99D-64A4732EE99A}")
+            End Get
+        End Property
+
+
+    End Class
+
+End Namespace
