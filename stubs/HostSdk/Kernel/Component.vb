@@ -1,0 +1,300 @@
+' Stand-in for the host SDK: components, their parameter managers and the solver, written from this project's calls.
+Imports Grasshopper.Kernel.Data
+Imports Grasshopper.Kernel.Parameters
+Imports Grasshopper.Kernel.Types
+
+Namespace Grasshopper.Kernel
+  Public Interface IGH_Component
+    Inherits IGH_ActiveObject
+    ReadOnly Property Params As GH_ComponentParamServer
+  End Interface
+
+  Public Class GH_ComponentParamServer
+    Public ReadOnly Property Input As New List(Of IGH_Param)
+    Public ReadOnly Property Output As New List(Of IGH_Param)
+
+    Public Sub RegisterInputParam(param As IGH_Param)
+      Input.Add(param)
+    End Sub
+
+    Public Sub RegisterOutputParam(param As IGH_Param)
+      Output.Add(param)
+    End Sub
+  End Class
+
+  Public Interface IGH_DataAccess
+    ReadOnly Property Iteration As Integer
+    Function GetData(Of T)(index As Integer, ByRef destination As T) As Boolean
+    Function GetDataList(Of T)(index As Integer, list As List(Of T)) As Boolean
+    Function SetData(index As Integer, data As Object) As Boolean
+    Function SetDataList(index As Integer, data As IEnumerable) As Boolean
+  End Interface
+
+  Public MustInherit Class GH_Component
+    Inherits GH_ActiveObject
+    Implements IGH_Component
+
+    Private ReadOnly m_params As New GH_ComponentParamServer()
+
+    Protected Sub New(name As String, nickname As String, description As String, category As String, subCategory As String)
+      MyBase.New(name, nickname, description, category, subCategory)
+      RegisterInputParams(New GH_InputParamManager(Me))
+      RegisterOutputParams(New GH_OutputParamManager(Me))
+    End Sub
+
+    Public ReadOnly Property Params As GH_ComponentParamServer Implements IGH_Component.Params
+      Get
+        Return m_params
+      End Get
+    End Property
+
+    Public Property Message As String
+
+    Protected MustOverride Sub RegisterInputParams(pManager As GH_InputParamManager)
+    Protected MustOverride Sub RegisterOutputParams(pManager As GH_OutputParamManager)
+    Protected MustOverride Sub SolveInstance(DA As IGH_DataAccess)
+
+    Protected Overridable Sub BeforeSolveInstance()
+    End Sub
+
+    Public Overrides Sub CollectData()
+      For Each p As IGH_Param In m_params.Input
+        p.CollectData()
+      Next
+    End Sub
+
+    ''' <summary>Solves the component over its collected input data: once per item combination
+    ''' (longest list), in each matched set of branches.</summary>
+    Public Overrides Sub ComputeData()
+      ClearRuntimeMessages()
+      For Each p As IGH_Param In m_params.Output
+        p.VolatileData.Clear()
+      Next
+      For Each p As IGH_Param In m_params.Input
+        If Not p.Optional AndAlso p.VolatileData.DataCount = 0 Then
+          AddRuntimeMessage(GH_RuntimeMessageLevel.Warning, String.Format("Input parameter {0} failed to collect data", p.NickName))
+          Return
+        End If
+      Next
+      BeforeSolveInstance()
+      Dim access As New GH_SolveAccess(Me)
+      Try
+        access.Run(AddressOf SolveInstance)
+      Catch ex As Exception
+        AddRuntimeMessage(GH_RuntimeMessageLevel.Error, ex.Message)
+      End Try
+    End Sub
+
+    Public MustInherit Class GH_ParamManager
+      Protected ReadOnly m_owner As GH_Component
+
+      Friend Sub New(owner As GH_Component)
+        m_owner = owner
+      End Sub
+
+      Protected MustOverride ReadOnly Property Side As List(Of IGH_Param)
+
+      Public Function AddParameter(param As IGH_Param, name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        param.Name = name : param.NickName = nickname : param.Description = description : param.Access = access
+        Side.Add(param)
+        Return Side.Count - 1
+      End Function
+
+      Protected Function Add(param As IGH_Param, name As String, nickname As String, description As String, access As GH_ParamAccess, ParamArray defaults As Object()) As Integer
+        If defaults.Length > 0 Then DirectCast(param, IGH_ParamData).SetPersistentData(defaults)
+        Return AddParameter(param, name, nickname, description, access)
+      End Function
+
+      Default Public ReadOnly Property Param(index As Integer) As IGH_Param
+        Get
+          Return Side(index)
+        End Get
+      End Property
+
+      Public Function AddGenericParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_GenericObject(), name, nickname, description, access)
+      End Function
+
+      Public Function AddBooleanParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Boolean(), name, nickname, description, access)
+      End Function
+
+      Public Function AddIntegerParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Integer(), name, nickname, description, access)
+      End Function
+
+      Public Function AddNumberParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Number(), name, nickname, description, access)
+      End Function
+
+      Public Function AddComplexNumberParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Complex(), name, nickname, description, access)
+      End Function
+
+      Public Function AddIntervalParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Interval(), name, nickname, description, access)
+      End Function
+
+      Public Function AddInterval2DParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Interval2D(), name, nickname, description, access)
+      End Function
+
+      Public Function AddMatrixParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Matrix(), name, nickname, description, access)
+      End Function
+
+      Public Function AddPointParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Point(), name, nickname, description, access)
+      End Function
+    End Class
+
+    ''' <summary>Registers inputs; the overloads with a default give an unwired input its persistent data.</summary>
+    Public Class GH_InputParamManager
+      Inherits GH_ParamManager
+
+      Friend Sub New(owner As GH_Component)
+        MyBase.New(owner)
+      End Sub
+
+      Protected Overrides ReadOnly Property Side As List(Of IGH_Param)
+        Get
+          Return m_owner.Params.Input
+        End Get
+      End Property
+
+      Public Overloads Function AddBooleanParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Boolean) As Integer
+        Return Add(New Param_Boolean(), name, nickname, description, access, [default])
+      End Function
+
+      Public Overloads Function AddIntegerParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Integer) As Integer
+        Return Add(New Param_Integer(), name, nickname, description, access, [default])
+      End Function
+
+      Public Overloads Function AddNumberParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Double) As Integer
+        Return Add(New Param_Number(), name, nickname, description, access, [default])
+      End Function
+
+      Public Overloads Function AddNumberParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, defaults As IEnumerable(Of Double)) As Integer
+        Return Add(New Param_Number(), name, nickname, description, access, defaults.Cast(Of Object)().ToArray())
+      End Function
+
+      Public Overloads Function AddIntervalParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Rhino.Geometry.Interval) As Integer
+        Return Add(New Param_Interval(), name, nickname, description, access, [default])
+      End Function
+    End Class
+
+    Public Class GH_OutputParamManager
+      Inherits GH_ParamManager
+
+      Friend Sub New(owner As GH_Component)
+        MyBase.New(owner)
+      End Sub
+
+      Protected Overrides ReadOnly Property Side As List(Of IGH_Param)
+        Get
+          Return m_owner.Params.Output
+        End Get
+      End Property
+    End Class
+  End Class
+
+  ''' <summary>The data access of one solution: it walks the iterations and hands each one its
+  ''' input items and output target path.</summary>
+  Friend Class GH_SolveAccess
+    Implements IGH_DataAccess
+
+    Private ReadOnly m_owner As GH_Component
+    Private m_iteration As Integer
+    Private m_branch As Integer
+    Private m_item As Integer
+    Private m_path As GH_Path
+    Private m_assigned As Boolean()
+
+    Friend Sub New(owner As GH_Component)
+      m_owner = owner
+    End Sub
+
+    Private ReadOnly Property Inputs As List(Of IGH_Param)
+      Get
+        Return m_owner.Params.Input
+      End Get
+    End Property
+
+    Friend Sub Run(solve As Action(Of IGH_DataAccess))
+      Dim matched = Inputs.Where(Function(p) p.Access <> GH_ParamAccess.tree).ToList()
+      Dim branches As Integer = Math.Max(1, matched.Select(Function(p) p.VolatileData.PathCount).DefaultIfEmpty(0).Max())
+      Dim leader As IGH_Param = matched.FirstOrDefault(Function(p) p.VolatileData.PathCount = branches)
+      For m_branch = 0 To branches - 1
+        m_path = If(leader Is Nothing, New GH_Path(0), leader.VolatileData.Paths(m_branch))
+        Dim items As Integer = 1
+        For Each p As IGH_Param In matched
+          If p.Access = GH_ParamAccess.item Then
+            Dim b As IList = CurrentBranch(p)
+            If b IsNot Nothing Then items = Math.Max(items, b.Count)
+          End If
+        Next
+        For m_item = 0 To items - 1
+          m_assigned = New Boolean(m_owner.Params.Output.Count - 1) {}
+          solve(Me)
+          For o As Integer = 0 To m_assigned.Length - 1
+            If Not m_assigned(o) AndAlso m_owner.Params.Output(o).Access = GH_ParamAccess.item Then Append(o, Nothing)
+          Next
+          m_iteration += 1
+        Next
+      Next
+    End Sub
+
+    Public ReadOnly Property Iteration As Integer Implements IGH_DataAccess.Iteration
+      Get
+        Return m_iteration
+      End Get
+    End Property
+
+    ''' <summary>The branch of an input matched to the current one: the last branch repeats.</summary>
+    Private Function CurrentBranch(p As IGH_Param) As IList
+      Dim tree As IGH_Structure = p.VolatileData
+      If tree.PathCount = 0 Then Return Nothing
+      Return tree.Branch(Math.Min(m_branch, tree.PathCount - 1))
+    End Function
+
+    Public Function GetData(Of T)(index As Integer, ByRef destination As T) As Boolean Implements IGH_DataAccess.GetData
+      Dim b As IList = CurrentBranch(Inputs(index))
+      If b Is Nothing OrElse b.Count = 0 Then Return False
+      Dim goo = DirectCast(b(Math.Min(m_item, b.Count - 1)), IGH_Goo)
+      Dim value As T
+      If Not GH_GooTypes.Cast(goo, value) Then Return False
+      destination = value
+      Return True
+    End Function
+
+    Public Function GetDataList(Of T)(index As Integer, list As List(Of T)) As Boolean Implements IGH_DataAccess.GetDataList
+      Dim b As IList = CurrentBranch(Inputs(index))
+      If b Is Nothing OrElse b.Count = 0 Then Return False
+      For Each goo As IGH_Goo In b
+        Dim value As T
+        If GH_GooTypes.Cast(goo, value) OrElse Not GetType(T).IsValueType Then list.Add(value)
+      Next
+      Return True
+    End Function
+
+    Private Sub Append(index As Integer, data As Object)
+      m_assigned(index) = True
+      DirectCast(m_owner.Params.Output(index), IGH_ParamData).AppendVolatile(GH_GooTypes.Wrap(data), m_path)
+    End Sub
+
+    Public Function SetData(index As Integer, data As Object) As Boolean Implements IGH_DataAccess.SetData
+      Append(index, data)
+      Return True
+    End Function
+
+    Public Function SetDataList(index As Integer, data As IEnumerable) As Boolean Implements IGH_DataAccess.SetDataList
+      m_assigned(index) = True
+      m_owner.Params.Output(index).VolatileData.EnsurePath(m_path)
+      If data Is Nothing Then Return False
+      For Each item As Object In data
+        Append(index, item)
+      Next
+      Return True
+    End Function
+  End Class
+End Namespace

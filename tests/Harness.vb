@@ -1,0 +1,15 @@
+''' <summary>Runs the runner on a command line and returns what it prints.</summary>
+Public Module Harness
+  Public Function Run(ParamArray args As String()) As String
+    Dim out As New StringWriter()
+    Global.Run.Runner.Execute(args, out)
+    Return out.ToString().Replace(vbCrLf, vbLf)
+  End Function
+
+  ''' <summary>The items of one output's first branch, as printed.</summary>
+  Public Function Items(printed As String, output As String) As String()
+    Dim lines = printed.Split(ChrW(10))
+    Dim start = Array.FindIndex(lines, Function(l) l.EndsWith("(" & output & ")"))
+    Return lines.Skip(start + 2).TakeWhile(Function(l) l.StartsWith("    ")).Select(Function(l) l.Trim()).ToArray()
+  End Function
+End Module
