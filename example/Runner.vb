@@ -3,6 +3,8 @@
 Imports System.Globalization
 Imports System.Reflection
 Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
+Imports GH_IO.Serialization
 Imports Grasshopper.Kernel
 Imports Grasshopper.Kernel.Data
 Imports Grasshopper.Kernel.Parameters
@@ -35,7 +37,7 @@ Public NotInheritable Class Runner
   End Function
 
   Private Function Run(args As String()) As Integer
-    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--upgrade] | --list")
+    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--reload] [--upgrade] | --list")
     Dim objects = m_plugin.GetTypes().
       Where(Function(t) t.IsPublic AndAlso Not t.IsAbstract AndAlso GetType(IGH_DocumentObject).IsAssignableFrom(t) AndAlso t.GetConstructor(Type.EmptyTypes) IsNot Nothing).
       Select(Function(t) DirectCast(Activator.CreateInstance(t), IGH_DocumentObject)).ToList()
@@ -48,14 +50,34 @@ Public NotInheritable Class Runner
 
     Dim obj As IGH_DocumentObject = Find(objects, args(0))
     Dim upgrading As Boolean = False
-    For Each arg As String In args.Skip(1)
-      If arg = "--upgrade" Then
-        upgrading = True
-      ElseIf arg.Contains("=") AndAlso Not arg.StartsWith("--") Then
-        Wire(DirectCast(obj, IGH_Component), arg.Substring(0, arg.IndexOf("="c)), arg.Substring(arg.IndexOf("="c) + 1))
-      Else
-        Throw New ArgumentException("Unknown argument: " & arg)
+    Dim chunk As New GH_LooseChunk("Object")
+    Dim wires As New List(Of String)
+    Dim i As Integer = 1
+    While i < args.Length
+      Dim arg = args(i)
+      Dim value = If(i + 1 < args.Length, args(i + 1), Nothing)
+      If arg.StartsWith("--") AndAlso arg <> "--upgrade" AndAlso arg <> "--reload" Then
+        If value Is Nothing Then Throw New ArgumentException(arg & " needs a value")
+        i += 1
       End If
+      Select Case arg
+        Case "--upgrade" : upgrading = True
+        Case "--reload" : obj = Reload(obj)
+        Case "--init" : DirectCast(obj, IGH_InitCodeAware).SetInitCode(value)
+        Case "--menu" : ClickMenu(obj, value)
+        Case "--read"
+          If Not value.Contains("=") Then Throw New ArgumentException("--read takes KEY=VALUE")
+          chunk.SetItem(value.Substring(0, value.IndexOf("="c)), value.Substring(value.IndexOf("="c) + 1))
+          obj.Read(chunk)
+        Case Else
+          If arg.StartsWith("--") OrElse Not arg.Contains("=") Then Throw New ArgumentException("Unknown argument: " & arg)
+          wires.Add(arg)
+      End Select
+      i += 1
+    End While
+    For Each w In wires
+      Dim at = w.IndexOf("="c)
+      Wire(DirectCast(obj, IGH_Component), w.Substring(0, at), w.Substring(at + 1))
     Next
     If upgrading Then obj = Upgrade(obj)
 
@@ -91,7 +113,7 @@ Public NotInheritable Class Runner
   Private Sub Wire(component As IGH_Component, name As String, values As String)
     Dim input = component.Params.Input.FirstOrDefault(Function(p) p.NickName = name)
     If input Is Nothing Then input = component.Params.Input.FirstOrDefault(Function(p) p.Name = name)
-    If input Is Nothing Then Throw New ArgumentException(String.Format("{0} has no input {1}", component.Name, name))
+    If input Is Nothing Then input = AddInput(component, name)
     Dim source As New Param_GenericObject()
     Dim branches = values.Split("|"c)
     For b As Integer = 0 To branches.Length - 1
@@ -111,6 +133,66 @@ Public NotInheritable Class Runner
     input.AddSource(source)
     m_sources.Add(source)
   End Sub
+
+  ''' <summary>Adds an input to a variable-parameter component the way the host's zoom buttons
+  ''' do, at the end, and names it.</summary>
+  Private Function AddInput(component As IGH_Component, name As String) As IGH_Param
+    Dim index = component.Params.Input.Count
+    Dim param As IGH_Param = Nothing
+    Dim current = TryCast(component, IGH_VariableParameterComponent)
+    Dim older = TryCast(component, IGH_VarParamComponent)
+    If current IsNot Nothing AndAlso current.CanInsertParameter(GH_ParameterSide.Input, index) Then
+      param = current.CreateParameter(GH_ParameterSide.Input, index)
+    ElseIf older IsNot Nothing AndAlso older.IsInputVariable Then
+      param = older.ConstructVariable(New GH_VarParamEventArgs(GH_VarParamSide.Input, index))
+    End If
+    If param Is Nothing Then Throw New ArgumentException(String.Format("{0} has no input {1}", component.Name, name))
+    If param.MutableNickName Then param.NickName = name
+    component.Params.RegisterInputParam(param, index)
+    If current IsNot Nothing Then current.VariableParameterMaintenance() Else older.ParametersModified(GH_VarParamSide.Input)
+    component.Params.OnParametersChanged()
+    Return param
+  End Function
+
+  ''' <summary>Clicks a context-menu item, or types VALUE into the text box under it (TEXT=VALUE).</summary>
+  Private Sub ClickMenu(obj As IGH_DocumentObject, text As String)
+    Dim menu As New ToolStripDropDown()
+    obj.AppendMenuItems(menu)
+    Dim typed As String = Nothing
+    Dim item = FindMenuItem(menu.Items, text)
+    If item Is Nothing AndAlso text.Contains("=") Then
+      typed = text.Substring(text.IndexOf("="c) + 1)
+      item = FindMenuItem(menu.Items, text.Substring(0, text.IndexOf("="c)))
+    End If
+    If item Is Nothing Then Throw New ArgumentException(String.Format("{0} has no menu item {1}", obj.Name, text))
+    If Not item.Enabled Then Throw New ArgumentException(String.Format("The menu item {0} is disabled", item.Text))
+    If typed Is Nothing Then
+      item.PerformClick()
+      Return
+    End If
+    Dim box = item.DropDownItems.OfType(Of ToolStripTextBox)().FirstOrDefault()
+    If box Is Nothing Then Throw New ArgumentException(String.Format("The menu item {0} has no text box", item.Text))
+    box.Text = typed
+    GetType(ToolStripTextBox).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+  End Sub
+
+  Private Function FindMenuItem(items As ToolStripItemCollection, text As String) As ToolStripMenuItem
+    For Each item In items.OfType(Of ToolStripMenuItem)()
+      If item.Text = text Then Return item
+      Dim inner = FindMenuItem(item.DropDownItems, text)
+      If inner IsNot Nothing Then Return inner
+    Next
+    Return Nothing
+  End Function
+
+  ''' <summary>Saves the object and opens it again: Write, then Read into a fresh instance.</summary>
+  Private Function Reload(obj As IGH_DocumentObject) As IGH_DocumentObject
+    Dim chunk As New GH_LooseChunk("Object")
+    obj.Write(chunk)
+    Dim fresh = DirectCast(Activator.CreateInstance(obj.GetType()), IGH_DocumentObject)
+    fresh.Read(chunk)
+    Return fresh
+  End Function
 
   ''' <summary>One item: a TypeName: prefix casts through that type; items for a generic input
   ''' are read as Integer, Number or Boolean where they parse, else Text.</summary>

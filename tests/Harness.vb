@@ -10,6 +10,6 @@ Public Module Harness
   Public Function Items(printed As String, output As String) As String()
     Dim lines = printed.Split(ChrW(10))
     Dim start = Array.FindIndex(lines, Function(l) l.EndsWith("(" & output & ")"))
-    Return lines.Skip(start + 2).TakeWhile(Function(l) l.StartsWith("    ")).Select(Function(l) l.Trim()).ToArray()
+    Return lines.Skip(start + 2).TakeWhile(Function(l) l.StartsWith("    ")).Select(Function(l) l.Substring(4)).ToArray()
   End Function
 End Module

@@ -9,25 +9,68 @@ Namespace Grasshopper.Kernel
     ReadOnly Property Params As GH_ComponentParamServer
   End Interface
 
+  ''' <summary>The inputs and outputs of a component; it relays their changes as its events.</summary>
   Public Class GH_ComponentParamServer
     Public ReadOnly Property Input As New List(Of IGH_Param)
     Public ReadOnly Property Output As New List(Of IGH_Param)
 
+    Public Event ParameterSourcesChanged As EventHandler(Of GH_ParamServerEventArgs)
+
     Public Sub RegisterInputParam(param As IGH_Param)
-      Input.Add(param)
+      RegisterInputParam(param, Input.Count)
+    End Sub
+
+    Public Sub RegisterInputParam(param As IGH_Param, index As Integer)
+      Input.Insert(index, param)
+      AddHandler param.ObjectChanged, AddressOf ParamChanged
     End Sub
 
     Public Sub RegisterOutputParam(param As IGH_Param)
       Output.Add(param)
     End Sub
+
+    ''' <summary>Tells the host that parameters were added or removed; it lays the object out again.</summary>
+    Public Sub OnParametersChanged()
+    End Sub
+
+    Private Sub ParamChanged(sender As IGH_DocumentObject, e As GH_ObjectChangedEventArgs)
+      Dim param = DirectCast(sender, IGH_Param)
+      Dim index = Input.IndexOf(param)
+      Dim side = If(index < 0, GH_ParameterSide.Output, GH_ParameterSide.Input)
+      If index < 0 Then index = Output.IndexOf(param)
+      Dim args As New GH_ParamServerEventArgs(side, index, param, e)
+      If e.Type = GH_ObjectEventType.Sources Then RaiseEvent ParameterSourcesChanged(Me, args)
+    End Sub
+
+    ''' <summary>The first of the characters, else the first pair of them, not yet used as a nickname.</summary>
+    Public Shared Function InventUniqueNickname(characters As String, existing As IEnumerable(Of String)) As String
+      Dim taken As New HashSet(Of String)(existing, StringComparer.OrdinalIgnoreCase)
+      For Each c As Char In characters
+        If Not taken.Contains(c) Then Return c
+      Next
+      For Each a As Char In characters
+        For Each b As Char In characters
+          If Not taken.Contains(a & b) Then Return a & b
+        Next
+      Next
+      Return characters.Substring(0, 1) & (taken.Count + 1)
+    End Function
+
+    Public Shared Function InventUniqueNickname(characters As String, existing As IEnumerable(Of IGH_Param)) As String
+      Return InventUniqueNickname(characters, existing.Select(Function(p) p.NickName))
+    End Function
   End Class
 
   Public Interface IGH_DataAccess
     ReadOnly Property Iteration As Integer
     Function GetData(Of T)(index As Integer, ByRef destination As T) As Boolean
     Function GetDataList(Of T)(index As Integer, list As List(Of T)) As Boolean
+    Function GetDataTree(Of T As IGH_Goo)(index As Integer, ByRef tree As GH_Structure(Of T)) As Boolean
     Function SetData(index As Integer, data As Object) As Boolean
     Function SetDataList(index As Integer, data As IEnumerable) As Boolean
+    Function SetDataTree(index As Integer, tree As IGH_Structure) As Boolean
+    Function ParameterTargetPath(index As Integer) As GH_Path
+    Sub DisableGapLogic()
   End Interface
 
   Public MustInherit Class GH_Component
@@ -55,6 +98,31 @@ Namespace Grasshopper.Kernel
     Protected MustOverride Sub SolveInstance(DA As IGH_DataAccess)
 
     Protected Overridable Sub BeforeSolveInstance()
+    End Sub
+
+    ''' <summary>The component's context menu: the items the component adds.</summary>
+    Public Overrides Function AppendMenuItems(menu As Windows.Forms.ToolStripDropDown) As Boolean
+      AppendAdditionalComponentMenuItems(menu)
+      Return True
+    End Function
+
+    Protected Overridable Sub AppendAdditionalComponentMenuItems(menu As Windows.Forms.ToolStripDropDown)
+    End Sub
+
+    ''' <summary>Gives an input the init code typed at placement as its persistent data; False
+    ''' where the text does not cast to the input's type.</summary>
+    Protected Function AssignInitCodeToInputParameter(index As Integer, code As String) As Boolean
+      Dim param As IGH_Param = m_params.Input(index)
+      Dim goo As IGH_Goo = If(GH_GooTypes.Create(param.Type), New GH_String())
+      If Not goo.CastFrom(code) Then Return False
+      DirectCast(param, IGH_ParamData).SetPersistentData(goo)
+      Return True
+    End Function
+
+    Public Overrides Sub ExpireSolution(recompute As Boolean)
+      For Each p As IGH_Param In m_params.Output
+        p.VolatileData.Clear()
+      Next
     End Sub
 
     Public Overrides Sub CollectData()
@@ -96,9 +164,11 @@ Namespace Grasshopper.Kernel
 
       Public Function AddParameter(param As IGH_Param, name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
         param.Name = name : param.NickName = nickname : param.Description = description : param.Access = access
-        Side.Add(param)
+        Register(param)
         Return Side.Count - 1
       End Function
+
+      Protected MustOverride Sub Register(param As IGH_Param)
 
       Protected Function Add(param As IGH_Param, name As String, nickname As String, description As String, access As GH_ParamAccess, ParamArray defaults As Object()) As Integer
         If defaults.Length > 0 Then DirectCast(param, IGH_ParamData).SetPersistentData(defaults)
@@ -125,6 +195,10 @@ Namespace Grasshopper.Kernel
 
       Public Function AddNumberParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
         Return Add(New Param_Number(), name, nickname, description, access)
+      End Function
+
+      Public Function AddTextParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_String(), name, nickname, description, access)
       End Function
 
       Public Function AddComplexNumberParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
@@ -162,6 +236,14 @@ Namespace Grasshopper.Kernel
         End Get
       End Property
 
+      Protected Overrides Sub Register(param As IGH_Param)
+        m_owner.Params.RegisterInputParam(param)
+      End Sub
+
+      Public Function AddCultureParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Globalization.CultureInfo) As Integer
+        Return Add(New Param_Culture(), name, nickname, description, access, [default])
+      End Function
+
       Public Overloads Function AddBooleanParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Boolean) As Integer
         Return Add(New Param_Boolean(), name, nickname, description, access, [default])
       End Function
@@ -195,6 +277,10 @@ Namespace Grasshopper.Kernel
           Return m_owner.Params.Output
         End Get
       End Property
+
+      Protected Overrides Sub Register(param As IGH_Param)
+        m_owner.Params.RegisterOutputParam(param)
+      End Sub
     End Class
   End Class
 
@@ -209,6 +295,7 @@ Namespace Grasshopper.Kernel
     Private m_item As Integer
     Private m_path As GH_Path
     Private m_assigned As Boolean()
+    Private m_gapLogic As Boolean
 
     Friend Sub New(owner As GH_Component)
       m_owner = owner
@@ -235,9 +322,11 @@ Namespace Grasshopper.Kernel
         Next
         For m_item = 0 To items - 1
           m_assigned = New Boolean(m_owner.Params.Output.Count - 1) {}
+          m_gapLogic = True
           solve(Me)
+          ' Gap logic: an item output that was given nothing in this iteration gets a null.
           For o As Integer = 0 To m_assigned.Length - 1
-            If Not m_assigned(o) AndAlso m_owner.Params.Output(o).Access = GH_ParamAccess.item Then Append(o, Nothing)
+            If m_gapLogic AndAlso Not m_assigned(o) AndAlso m_owner.Params.Output(o).Access = GH_ParamAccess.item Then Append(o, Nothing)
           Next
           m_iteration += 1
         Next
@@ -276,6 +365,42 @@ Namespace Grasshopper.Kernel
       Next
       Return True
     End Function
+
+    ''' <summary>The whole tree of an input, cast to T.</summary>
+    Public Function GetDataTree(Of T As IGH_Goo)(index As Integer, ByRef tree As GH_Structure(Of T)) As Boolean Implements IGH_DataAccess.GetDataTree
+      Dim source As IGH_Structure = Inputs(index).VolatileData
+      If TypeOf source Is GH_Structure(Of T) Then tree = DirectCast(source, GH_Structure(Of T)) : Return True
+      tree = New GH_Structure(Of T)
+      For b As Integer = 0 To source.PathCount - 1
+        Dim list = tree.EnsurePath(source.Paths(b))
+        For Each goo As IGH_Goo In source.Branch(b)
+          Dim value As T
+          GH_GooTypes.Cast(goo, value)
+          list.Add(value)
+        Next
+      Next
+      Return True
+    End Function
+
+    Public Function SetDataTree(index As Integer, tree As IGH_Structure) As Boolean Implements IGH_DataAccess.SetDataTree
+      m_assigned(index) = True
+      Dim target As IGH_Param = m_owner.Params.Output(index)
+      For b As Integer = 0 To tree.PathCount - 1
+        target.VolatileData.EnsurePath(tree.Paths(b))
+        For Each item As Object In tree.Branch(b)
+          DirectCast(target, IGH_ParamData).AppendVolatile(item, tree.Paths(b))
+        Next
+      Next
+      Return True
+    End Function
+
+    Public Function ParameterTargetPath(index As Integer) As GH_Path Implements IGH_DataAccess.ParameterTargetPath
+      Return m_path
+    End Function
+
+    Public Sub DisableGapLogic() Implements IGH_DataAccess.DisableGapLogic
+      m_gapLogic = False
+    End Sub
 
     Private Sub Append(index As Integer, data As Object)
       m_assigned(index) = True

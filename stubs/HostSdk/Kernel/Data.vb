@@ -142,6 +142,17 @@ Namespace Grasshopper.Kernel.Data
       EnsurePath(path).AddRange(data)
     End Sub
 
+    ''' <summary>Appends the branches of another tree at their own paths.</summary>
+    Public Sub MergeStructure(other As GH_Structure(Of T))
+      For b As Integer = 0 To other.PathCount - 1
+        AppendRange(other.Branch(b), other.Paths(b))
+      Next
+    End Sub
+
+    Public Function FlattenData() As List(Of T)
+      Return m_data.Values.SelectMany(Function(b) b).ToList()
+    End Function
+
     Public Sub Clear() Implements IGH_Structure.Clear
       m_data.Clear()
     End Sub

@@ -394,6 +394,38 @@ Namespace Grasshopper.Kernel.Types
     End Function
   End Class
 
+  ''' <summary>A culture, printed and parsed by its name (en-US); the invariant culture is "Invariant".</summary>
+  Public Class GH_Culture
+    Inherits GH_Goo(Of CultureInfo)
+    Public Sub New()
+    End Sub
+    Public Sub New(value As CultureInfo)
+      MyBase.New(value)
+    End Sub
+    Public Overrides ReadOnly Property TypeName As String
+      Get
+        Return "Culture"
+      End Get
+    End Property
+    Public Overrides Function ToString() As String
+      If Value Is Nothing Then Return "<null>"
+      Return If(Value.Name.Length = 0, "Invariant", Value.Name)
+    End Function
+    Public Overrides Function CastFrom(source As Object) As Boolean
+      If TypeOf source Is IGH_Goo Then source = DirectCast(source, IGH_Goo).ScriptVariable()
+      If TypeOf source Is CultureInfo Then Value = DirectCast(source, CultureInfo) : Return True
+      If Not TypeOf source Is String Then Return False
+      Dim name = CStr(source).Trim()
+      If name.Equals("Invariant", StringComparison.OrdinalIgnoreCase) Then Value = CultureInfo.InvariantCulture : Return True
+      Try
+        Value = CultureInfo.GetCultureInfo(name)
+        Return True
+      Catch ex As CultureNotFoundException
+        Return False
+      End Try
+    End Function
+  End Class
+
   Public Class GH_Point
     Inherits GH_QuickCastGoo(Of Point3d)
     Public Sub New()

@@ -1,5 +1,6 @@
 ' Stand-in for the host SDK: document objects, parameters and their interfaces, written from this project's calls.
 Imports System.Drawing
+Imports System.Windows.Forms
 Imports Grasshopper.Kernel.Data
 Imports Grasshopper.Kernel.Types
 
@@ -39,6 +40,10 @@ Namespace Grasshopper.Kernel
     Inherits IGH_InstanceDescription
     ReadOnly Property ComponentGuid As Guid
     ReadOnly Property Exposure As GH_Exposure
+    Event ObjectChanged As GH_ObjectChangedEventHandler
+    Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
+    Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
+    Function AppendMenuItems(menu As Windows.Forms.ToolStripDropDown) As Boolean
   End Interface
 
   Public Interface IGH_ActiveObject
@@ -111,6 +116,51 @@ Namespace Grasshopper.Kernel
         Return Icon
       End Get
     End Property
+
+    Public Event ObjectChanged As GH_ObjectChangedEventHandler Implements IGH_DocumentObject.ObjectChanged
+
+    Protected Sub OnObjectChanged(type As GH_ObjectEventType)
+      RaiseEvent ObjectChanged(Me, New GH_ObjectChangedEventArgs(type))
+    End Sub
+
+    ''' <summary>Stores the object's settings in a chunk, as a saved file does.</summary>
+    Public Overridable Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean Implements IGH_DocumentObject.Write
+      Return True
+    End Function
+
+    Public Overridable Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean Implements IGH_DocumentObject.Read
+      Return True
+    End Function
+
+    ''' <summary>Fills the object's context menu; False where it has none.</summary>
+    Public Overridable Function AppendMenuItems(menu As ToolStripDropDown) As Boolean Implements IGH_DocumentObject.AppendMenuItems
+      Return False
+    End Function
+
+    ''' <summary>The host records an undo step here; the stand-in keeps no undo history.</summary>
+    Public Function RecordUndoEvent(name As String) As Guid
+      Return Guid.Empty
+    End Function
+
+    Public Shared Function Menu_AppendItem(menu As ToolStripDropDown, text As String) As ToolStripMenuItem
+      Return Menu_AppendItem(menu, text, Nothing, True, False)
+    End Function
+
+    Public Shared Function Menu_AppendItem(menu As ToolStripDropDown, text As String, click As EventHandler, enabled As Boolean, checked As Boolean) As ToolStripMenuItem
+      Dim item As New ToolStripMenuItem(text) With {.Enabled = enabled, .Checked = checked}
+      If click IsNot Nothing Then AddHandler item.Click, click
+      menu.Items.Add(item)
+      Return item
+    End Function
+
+    Public Shared Function Menu_AppendTextItem(menu As ToolStripDropDown, text As String, keydown As GUI.GH_MenuTextBox.KeyDownEventHandler, textchanged As GUI.GH_MenuTextBox.TextChangedEventHandler, lockOnFocus As Boolean) As ToolStripTextBox
+      Dim box As New ToolStripTextBox() With {.Text = text}
+      Dim wrapper As New GUI.GH_MenuTextBox(box)
+      If keydown IsNot Nothing Then AddHandler box.KeyDown, Sub(sender, e) keydown(wrapper, e)
+      If textchanged IsNot Nothing Then AddHandler box.TextChanged, Sub(sender, e) textchanged(wrapper, box.Text)
+      menu.Items.Add(box)
+      Return box
+    End Function
   End Class
 
   Public MustInherit Class GH_ActiveObject
@@ -141,6 +191,10 @@ Namespace Grasshopper.Kernel
 
     Public Sub ClearRuntimeMessages()
       m_messages.Clear()
+    End Sub
+
+    ''' <summary>Marks the solution out of date; the runner solves again when it needs the data.</summary>
+    Public Overridable Sub ExpireSolution(recompute As Boolean)
     End Sub
 
     Public MustOverride Sub CollectData() Implements IGH_ActiveObject.CollectData
@@ -219,6 +273,7 @@ Namespace Grasshopper.Kernel
 
     Public Sub AddSource(source As IGH_Param) Implements IGH_Param.AddSource
       m_sources.Add(source)
+      OnObjectChanged(GH_ObjectEventType.Sources)
     End Sub
 
     ''' <summary>Replaces the persistent data with these values, each cast to T.</summary>
@@ -323,6 +378,13 @@ Namespace Grasshopper.Kernel.Parameters
     Inherits GH_Param(Of GH_String)
     Public Sub New()
       MyBase.New("Text", "Txt", "Contains a collection of text fragments", "Params", "Primitive", GH_ParamAccess.item)
+    End Sub
+  End Class
+
+  Public Class Param_Culture
+    Inherits GH_Param(Of GH_Culture)
+    Public Sub New()
+      MyBase.New("Culture", "C", "Contains a collection of cultures", "Params", "Primitive", GH_ParamAccess.item)
     End Sub
   End Class
 
