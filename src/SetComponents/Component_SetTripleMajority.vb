@@ -59,6 +59,7 @@ Namespace SetComponents
       ' keeps duplicates out of the result.
       Dim _union As New IGH_QuickCastTable
       Dim _intersect As New IGH_QuickCastTable
+      Dim _newB As New IGH_QuickCastTable
       _majority = New List(Of IGH_QuickCast)()
 
       For i As Integer = 0 To _setA.Count - 1
@@ -72,16 +73,19 @@ Namespace SetComponents
         If _setB(i) Is Nothing Then Continue For
 
         ' A B member already in _union is reported only the first time. Otherwise it joins _union
-        ' so that C can match it.
+        ' after this loop, so that C can match it but a repeat inside B cannot.
         If _union.IsDefined(_setB(i)) Then
           If Not _intersect.IsDefined(_setB(i)) Then
             _intersect.AddItem(_setB(i))
             _majority.Add(_setB(i))
           End If
         Else
-          _union.AddItem(_setB(i))
+          _newB.AddItem(_setB(i))
         End If
 
+      Next
+      For Each x As IGH_QuickCast In _newB.Items
+        _union.AddItem(x)
       Next
 
       For i As Integer = 0 To _setC.Count - 1
@@ -89,13 +93,12 @@ Namespace SetComponents
 
         ' C is checked against A and B together, so a member shared only by B and C also
         ' qualifies.
+        ' C's own members do not join _union, so a repeat inside C does not count either.
         If _union.IsDefined(_setC(i)) Then
           If Not _intersect.IsDefined(_setC(i)) Then
             _intersect.AddItem(_setC(i))
             _majority.Add(_setC(i))
           End If
-        Else
-          _union.AddItem(_setC(i))
         End If
       Next
 

@@ -1,6 +1,7 @@
 ' Stand-in for the host SDK: the data wrappers ("goo") and their casts, written from this project's calls.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
+Imports System.Drawing
 Imports Rhino.Geometry
 
 Namespace Grasshopper.Kernel.Types
@@ -23,6 +24,7 @@ Namespace Grasshopper.Kernel.Types
     pt = 5 : point = 5 : GH_QCT_point = 5
     vec = 6 : vector = 6 : GH_QCT_vector = 6
     interval = 7 : domain = 7
+    col = 8
   End Enum
 
   ''' <summary>Conversions between the goo types: booleans, integers, numbers and complex
@@ -37,7 +39,30 @@ Namespace Grasshopper.Kernel.Types
     Function QC_Pt() As Point3d
     Function QC_Vec() As Vector3d
     Function QC_Interval() As Interval
+    Function QC_Col() As Color
+    Function QC_CompareTo(other As IGH_QuickCast) As Integer
+    Function QC_Distance(other As IGH_QuickCast) As Double
   End Interface
+
+  ''' <summary>A set of quick-cast values in the order they were added; two values are the same
+  ''' member where they compare equal.</summary>
+  Public Class IGH_QuickCastTable
+    Private ReadOnly m_items As New List(Of IGH_QuickCast)
+
+    Public ReadOnly Property Items As IEnumerable(Of IGH_QuickCast)
+      Get
+        Return m_items
+      End Get
+    End Property
+
+    Public Function IsDefined(item As IGH_QuickCast) As Boolean
+      Return m_items.Any(Function(x) x.QC_CompareTo(item) = 0)
+    End Function
+
+    Public Sub AddItem(item As IGH_QuickCast)
+      m_items.Add(item)
+    End Sub
+  End Class
 
   Public MustInherit Class GH_Goo(Of T)
     Implements IGH_Goo
@@ -183,6 +208,65 @@ Namespace Grasshopper.Kernel.Types
 
     Public Function QC_Interval() As Interval Implements IGH_QuickCast.QC_Interval
       Return Quick(Of Interval)()
+    End Function
+
+    Public Function QC_Col() As Color Implements IGH_QuickCast.QC_Col
+      Return Quick(Of Color)()
+    End Function
+
+    Private Shared Function Kind(t As GH_QuickCastType) As Integer
+      Select Case t
+        Case GH_QuickCastType.bool, GH_QuickCastType.int, GH_QuickCastType.num : Return 0
+        Case GH_QuickCastType.complex : Return 1
+        Case GH_QuickCastType.pt, GH_QuickCastType.vec : Return 2
+        Case Else : Return 3 + t
+      End Select
+    End Function
+
+    ''' <summary>Orders two values: numbers by value (an integer equals a number of the same
+    ''' value), complex numbers, points and vectors, domains and colours by their parts, and
+    ''' anything else, or values of different kinds, by their text.</summary>
+    Public Function QC_CompareTo(other As IGH_QuickCast) As Integer Implements IGH_QuickCast.QC_CompareTo
+      Dim a As Integer = Kind(QC_Type()), b As Integer = Kind(other.QC_Type())
+      If a <= 1 AndAlso b <= 1 AndAlso a + b > 0 Then a = 1 : b = 1
+      If a <> b Then Return String.CompareOrdinal(QC_Text(), other.QC_Text())
+      Select Case QC_Type()
+        Case GH_QuickCastType.bool, GH_QuickCastType.int, GH_QuickCastType.num
+          Return QC_Num().CompareTo(other.QC_Num())
+        Case GH_QuickCastType.complex
+          Return Compare({QC_Complex().Real, QC_Complex().Imaginary}, {other.QC_Complex().Real, other.QC_Complex().Imaginary})
+        Case GH_QuickCastType.pt, GH_QuickCastType.vec
+          Dim p = QC_Pt(), q = other.QC_Pt()
+          Return Compare({p.X, p.Y, p.Z}, {q.X, q.Y, q.Z})
+        Case GH_QuickCastType.interval
+          Return Compare({QC_Interval().T0, QC_Interval().T1}, {other.QC_Interval().T0, other.QC_Interval().T1})
+        Case GH_QuickCastType.col
+          Return QC_Col().ToArgb().CompareTo(other.QC_Col().ToArgb())
+        Case Else
+          Return String.CompareOrdinal(QC_Text(), other.QC_Text())
+      End Select
+    End Function
+
+    Private Shared Function Compare(a As Double(), b As Double()) As Integer
+      For i As Integer = 0 To a.Length - 1
+        If a(i) <> b(i) Then Return a(i).CompareTo(b(i))
+      Next
+      Return 0
+    End Function
+
+    ''' <summary>How far apart two values are: numbers and complex numbers by the size of their
+    ''' difference, points and vectors by the distance between them, colours by the distance of
+    ''' their channels. Other values cannot be measured and throw.</summary>
+    Public Function QC_Distance(other As IGH_QuickCast) As Double Implements IGH_QuickCast.QC_Distance
+      Dim a As Integer = Kind(QC_Type()), b As Integer = Kind(other.QC_Type())
+      If a = 0 AndAlso b = 0 Then Return Math.Abs(QC_Num() - other.QC_Num())
+      If a <= 1 AndAlso b <= 1 Then Return (QC_Complex() - other.QC_Complex()).Modulus()
+      If a = 2 AndAlso b = 2 Then Return QC_Pt().DistanceTo(other.QC_Pt())
+      If QC_Type() = GH_QuickCastType.col AndAlso other.QC_Type() = GH_QuickCastType.col Then
+        Dim c = QC_Col(), d = other.QC_Col()
+        Return Math.Sqrt((CInt(c.A) - d.A) ^ 2 + (CInt(c.R) - d.R) ^ 2 + (CInt(c.G) - d.G) ^ 2 + (CInt(c.B) - d.B) ^ 2)
+      End If
+      Throw New InvalidOperationException(String.Format("{0} and {1} cannot be measured against each other", TypeName, other.QC_Type()))
     End Function
 
     ''' <summary>Reads "x,y,z" with or without braces into three numbers.</summary>
@@ -394,6 +478,45 @@ Namespace Grasshopper.Kernel.Types
     End Function
   End Class
 
+  ''' <summary>A colour, printed and parsed as R,G,B (opaque), A,R,G,B, or a colour name.</summary>
+  Public Class GH_Colour
+    Inherits GH_QuickCastGoo(Of Color)
+    Public Sub New()
+    End Sub
+    Public Sub New(value As Color)
+      MyBase.New(value)
+    End Sub
+    Public Overrides ReadOnly Property TypeName As String
+      Get
+        Return "Colour"
+      End Get
+    End Property
+    Public Overrides Function QC_Type() As GH_QuickCastType
+      Return GH_QuickCastType.col
+    End Function
+    Public Overrides Function ToString() As String
+      Dim c = Value
+      If c.IsNamedColor Then Return c.Name
+      If c.A = 255 Then Return String.Format("{0},{1},{2}", c.R, c.G, c.B)
+      Return String.Format("{0},{1},{2},{3}", c.A, c.R, c.G, c.B)
+    End Function
+    Protected Overrides Function Convert(raw As Object, ByRef result As Color) As Boolean
+      If TypeOf raw Is Color Then result = DirectCast(raw, Color) : Return True
+      If Not TypeOf raw Is String Then Return False
+      Dim parts = CStr(raw).Split(","c)
+      Dim v(parts.Length - 1) As Integer
+      For i As Integer = 0 To parts.Length - 1
+        If Not Integer.TryParse(parts(i).Trim(), v(i)) OrElse v(i) < 0 OrElse v(i) > 255 Then v = Nothing : Exit For
+      Next
+      If v IsNot Nothing AndAlso v.Length = 3 Then result = Color.FromArgb(v(0), v(1), v(2)) : Return True
+      If v IsNot Nothing AndAlso v.Length = 4 Then result = Color.FromArgb(v(0), v(1), v(2), v(3)) : Return True
+      Dim named = Color.FromName(CStr(raw).Trim())
+      If Not named.IsKnownColor Then Return False
+      result = named
+      Return True
+    End Function
+  End Class
+
   ''' <summary>A culture, printed and parsed by its name (en-US); the invariant culture is "Invariant".</summary>
   Public Class GH_Culture
     Inherits GH_Goo(Of CultureInfo)
@@ -559,7 +682,7 @@ Namespace Grasshopper.Kernel.Types
     ''' <summary>Rows in brackets, values separated by commas: [1,0][0,1].</summary>
     Public Overrides Function ToString() As String
       If Value Is Nothing Then Return "<null>"
-      Dim sb As New Text.StringBuilder()
+      Dim sb As New System.Text.StringBuilder()
       For i As Integer = 0 To Value.RowCount - 1
         sb.Append("[")
         For j As Integer = 0 To Value.ColumnCount - 1
