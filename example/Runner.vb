@@ -37,7 +37,7 @@ Public NotInheritable Class Runner
   End Function
 
   Private Function Run(args As String()) As Integer
-    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--reload] [--upgrade] | --list")
+    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--add-output INDEX] [--reload] [--upgrade] | --list")
     Dim objects = m_plugin.GetTypes().
       Where(Function(t) t.IsPublic AndAlso Not t.IsAbstract AndAlso GetType(IGH_DocumentObject).IsAssignableFrom(t) AndAlso t.GetConstructor(Type.EmptyTypes) IsNot Nothing).
       Select(Function(t) DirectCast(Activator.CreateInstance(t), IGH_DocumentObject)).ToList()
@@ -65,6 +65,7 @@ Public NotInheritable Class Runner
         Case "--reload" : obj = Reload(obj)
         Case "--init" : DirectCast(obj, IGH_InitCodeAware).SetInitCode(value)
         Case "--menu" : ClickMenu(obj, value)
+        Case "--add-output" : AddOutput(DirectCast(obj, IGH_Component), Integer.Parse(value, CultureInfo.InvariantCulture))
         Case "--read"
           If Not value.Contains("=") Then Throw New ArgumentException("--read takes KEY=VALUE")
           chunk.SetItem(value.Substring(0, value.IndexOf("="c)), value.Substring(value.IndexOf("="c) + 1))
@@ -153,6 +154,15 @@ Public NotInheritable Class Runner
     component.Params.OnParametersChanged()
     Return param
   End Function
+
+  ''' <summary>Inserts an output at the index, the way the host's zoom buttons do.</summary>
+  Private Sub AddOutput(component As IGH_Component, index As Integer)
+    Dim variable = TryCast(component, IGH_VariableParameterComponent)
+    If variable Is Nothing OrElse Not variable.CanInsertParameter(GH_ParameterSide.Output, index) Then Throw New ArgumentException(String.Format("{0} takes no output at {1}", component.Name, index))
+    component.Params.RegisterOutputParam(variable.CreateParameter(GH_ParameterSide.Output, index), index)
+    variable.VariableParameterMaintenance()
+    component.Params.OnParametersChanged()
+  End Sub
 
   ''' <summary>Clicks a context-menu item, or types VALUE into the text box under it (TEXT=VALUE).</summary>
   Private Sub ClickMenu(obj As IGH_DocumentObject, text As String)

@@ -1,4 +1,7 @@
-''' <summary>Runs the runner on a command line and returns what it prints.</summary>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Runs the runner on a command line and returns what it prints. Tests run one at a
+''' time: the menus are Windows Forms controls, which Mono does not share between threads.</summary>
 Public Module Harness
   Public Function Run(ParamArray args As String()) As String
     Dim out As New StringWriter()

@@ -14,6 +14,8 @@ Namespace GH_IO.Serialization
     Function GetString(name As String) As String
     Function GetBoolean(name As String) As Boolean
     Function TryGetString(name As String, ByRef value As String) As Boolean
+    Function TryGetBoolean(name As String, ByRef value As Boolean) As Boolean
+    Function TryGetInt32(name As String, ByRef value As Integer) As Boolean
   End Interface
 
   ''' <summary>An in-memory chunk: what a writer stores, a reader reads back. Values given as
@@ -71,6 +73,18 @@ Namespace GH_IO.Serialization
     Public Function TryGetString(name As String, ByRef value As String) As Boolean Implements GH_IReader.TryGetString
       If Not ItemExists(name) Then Return False
       value = GetString(name)
+      Return True
+    End Function
+
+    Public Function TryGetBoolean(name As String, ByRef value As Boolean) As Boolean Implements GH_IReader.TryGetBoolean
+      If Not ItemExists(name) Then Return False
+      value = GetBoolean(name)
+      Return True
+    End Function
+
+    Public Function TryGetInt32(name As String, ByRef value As Integer) As Boolean Implements GH_IReader.TryGetInt32
+      If Not ItemExists(name) Then Return False
+      value = GetInt32(name)
       Return True
     End Function
   End Class

@@ -14,6 +14,8 @@ Namespace Grasshopper.Kernel
     Public ReadOnly Property Input As New List(Of IGH_Param)
     Public ReadOnly Property Output As New List(Of IGH_Param)
 
+    Public Event ParameterChanged As EventHandler(Of GH_ParamServerEventArgs)
+    Public Event ParameterNickNameChanged As EventHandler(Of GH_ParamServerEventArgs)
     Public Event ParameterSourcesChanged As EventHandler(Of GH_ParamServerEventArgs)
 
     Public Sub RegisterInputParam(param As IGH_Param)
@@ -26,8 +28,23 @@ Namespace Grasshopper.Kernel
     End Sub
 
     Public Sub RegisterOutputParam(param As IGH_Param)
-      Output.Add(param)
+      RegisterOutputParam(param, Output.Count)
     End Sub
+
+    Public Sub RegisterOutputParam(param As IGH_Param, index As Integer)
+      Output.Insert(index, param)
+      AddHandler param.ObjectChanged, AddressOf ParamChanged
+    End Sub
+
+    Public Function UnregisterInputParameter(param As IGH_Param) As Boolean
+      RemoveHandler param.ObjectChanged, AddressOf ParamChanged
+      Return Input.Remove(param)
+    End Function
+
+    Public Function UnregisterOutputParameter(param As IGH_Param) As Boolean
+      RemoveHandler param.ObjectChanged, AddressOf ParamChanged
+      Return Output.Remove(param)
+    End Function
 
     ''' <summary>Tells the host that parameters were added or removed; it lays the object out again.</summary>
     Public Sub OnParametersChanged()
@@ -39,6 +56,8 @@ Namespace Grasshopper.Kernel
       Dim side = If(index < 0, GH_ParameterSide.Output, GH_ParameterSide.Input)
       If index < 0 Then index = Output.IndexOf(param)
       Dim args As New GH_ParamServerEventArgs(side, index, param, e)
+      RaiseEvent ParameterChanged(Me, args)
+      If e.Type = GH_ObjectEventType.NickName Then RaiseEvent ParameterNickNameChanged(Me, args)
       If e.Type = GH_ObjectEventType.Sources Then RaiseEvent ParameterSourcesChanged(Me, args)
     End Sub
 
@@ -71,6 +90,7 @@ Namespace Grasshopper.Kernel
     Function SetDataTree(index As Integer, tree As IGH_Structure) As Boolean
     Function ParameterTargetPath(index As Integer) As GH_Path
     Sub DisableGapLogic()
+    Sub AbortComponentSolution()
   End Interface
 
   Public MustInherit Class GH_Component
@@ -92,6 +112,51 @@ Namespace Grasshopper.Kernel
     End Property
 
     Public Property Message As String
+
+    ''' <summary>Whether the component's preview is hidden.</summary>
+    Public Property Hidden As Boolean
+
+    ''' <summary>Writes the parameter layout, so that Read restores added and removed parameters.</summary>
+    Public Overrides Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
+      For Each side In {"Input", "Output"}
+        Dim list = If(side = "Input", m_params.Input, m_params.Output)
+        writer.SetInt32(side & "Count", list.Count)
+        For i As Integer = 0 To list.Count - 1
+          Dim key = side & i & ":"
+          writer.SetString(key & "Type", list(i).GetType().AssemblyQualifiedName)
+          writer.SetString(key & "Name", list(i).Name)
+          writer.SetString(key & "NickName", list(i).NickName)
+          writer.SetString(key & "Description", list(i).Description)
+          writer.SetInt32(key & "Access", list(i).Access)
+          writer.SetBoolean(key & "Optional", list(i).Optional)
+        Next
+      Next
+      Return True
+    End Function
+
+    Public Overrides Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
+      For Each side In {"Input", "Output"}
+        If Not reader.ItemExists(side & "Count") Then Continue For
+        Dim list = If(side = "Input", m_params.Input, m_params.Output)
+        Dim count = reader.GetInt32(side & "Count")
+        While list.Count > count
+          If side = "Input" Then m_params.UnregisterInputParameter(list(list.Count - 1)) Else m_params.UnregisterOutputParameter(list(list.Count - 1))
+        End While
+        For i As Integer = 0 To count - 1
+          Dim key = side & i & ":"
+          If i >= list.Count Then
+            Dim param = DirectCast(Activator.CreateInstance(Type.GetType(reader.GetString(key & "Type"))), IGH_Param)
+            If side = "Input" Then m_params.RegisterInputParam(param) Else m_params.RegisterOutputParam(param)
+          End If
+          list(i).Name = reader.GetString(key & "Name")
+          list(i).NickName = reader.GetString(key & "NickName")
+          list(i).Description = reader.GetString(key & "Description")
+          list(i).Access = CType(reader.GetInt32(key & "Access"), GH_ParamAccess)
+          list(i).Optional = reader.GetBoolean(key & "Optional")
+        Next
+      Next
+      Return True
+    End Function
 
     Protected MustOverride Sub RegisterInputParams(pManager As GH_InputParamManager)
     Protected MustOverride Sub RegisterOutputParams(pManager As GH_OutputParamManager)
@@ -197,6 +262,10 @@ Namespace Grasshopper.Kernel
         Return Add(New Param_Number(), name, nickname, description, access)
       End Function
 
+      Public Function AddPathParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_StructurePath(), name, nickname, description, access)
+      End Function
+
       Public Function AddTextParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
         Return Add(New Param_String(), name, nickname, description, access)
       End Function
@@ -296,6 +365,7 @@ Namespace Grasshopper.Kernel
     Private m_path As GH_Path
     Private m_assigned As Boolean()
     Private m_gapLogic As Boolean
+    Private m_abort As Boolean
 
     Friend Sub New(owner As GH_Component)
       m_owner = owner
@@ -329,6 +399,7 @@ Namespace Grasshopper.Kernel
             If m_gapLogic AndAlso Not m_assigned(o) AndAlso m_owner.Params.Output(o).Access = GH_ParamAccess.item Then Append(o, Nothing)
           Next
           m_iteration += 1
+          If m_abort Then Return
         Next
       Next
     End Sub
@@ -400,6 +471,11 @@ Namespace Grasshopper.Kernel
 
     Public Sub DisableGapLogic() Implements IGH_DataAccess.DisableGapLogic
       m_gapLogic = False
+    End Sub
+
+    ''' <summary>Ends the solution after this iteration.</summary>
+    Public Sub AbortComponentSolution() Implements IGH_DataAccess.AbortComponentSolution
+      m_abort = True
     End Sub
 
     Private Sub Append(index As Integer, data As Object)

@@ -117,6 +117,25 @@ Namespace Grasshopper.Kernel.Data
       Return m_data.Values(index)
     End Function
 
+    ''' <summary>The branch at a path; Nothing where there is none.</summary>
+    Public Function Branch(path As GH_Path) As List(Of T)
+      Dim list As List(Of T) = Nothing
+      m_data.TryGetValue(path, list)
+      Return list
+    End Function
+
+    Public Function DataList(path As GH_Path) As List(Of T)
+      Return Branch(path)
+    End Function
+
+    Public Function Path(index As Integer) As GH_Path
+      Return m_data.Keys(index)
+    End Function
+
+    Public Function PathExists(path As GH_Path) As Boolean
+      Return m_data.ContainsKey(path)
+    End Function
+
     Private Function IGH_Structure_Branch(index As Integer) As IList Implements IGH_Structure.Branch
       Return Branch(index)
     End Function

@@ -7,6 +7,7 @@ Imports Rhino.Geometry
 Namespace Grasshopper.Kernel.Types
   Public Interface IGH_Goo
     ReadOnly Property IsValid As Boolean
+    ReadOnly Property IsValidWhyNot As String
     ReadOnly Property TypeName As String
     ReadOnly Property TypeDescription As String
     Function Duplicate() As IGH_Goo
@@ -92,6 +93,14 @@ Namespace Grasshopper.Kernel.Types
     End Property
 
     Public MustOverride ReadOnly Property TypeName As String Implements IGH_Goo.TypeName
+
+    ''' <summary>Why the value is not valid; empty where it is.</summary>
+    Public Overridable ReadOnly Property IsValidWhyNot As String Implements IGH_Goo.IsValidWhyNot
+      Get
+        If IsValid Then Return String.Empty
+        Return String.Format("This {0} is not valid", TypeName)
+      End Get
+    End Property
 
     Public Overridable ReadOnly Property TypeDescription As String Implements IGH_Goo.TypeDescription
       Get
@@ -513,6 +522,30 @@ Namespace Grasshopper.Kernel.Types
       Dim named = Color.FromName(CStr(raw).Trim())
       If Not named.IsKnownColor Then Return False
       result = named
+      Return True
+    End Function
+  End Class
+
+  ''' <summary>A data tree path, printed and parsed as {0;1}.</summary>
+  Public Class GH_StructurePath
+    Inherits GH_Goo(Of Data.GH_Path)
+    Public Sub New()
+    End Sub
+    Public Sub New(value As Data.GH_Path)
+      MyBase.New(value)
+    End Sub
+    Public Overrides ReadOnly Property TypeName As String
+      Get
+        Return "Path"
+      End Get
+    End Property
+    Public Overrides Function CastFrom(source As Object) As Boolean
+      If TypeOf source Is IGH_Goo Then source = DirectCast(source, IGH_Goo).ScriptVariable()
+      If TypeOf source Is Data.GH_Path Then Value = DirectCast(source, Data.GH_Path) : Return True
+      If TypeOf source Is Integer Then Value = New Data.GH_Path(CInt(source)) : Return True
+      Dim path As Data.GH_Path = Nothing
+      If Not TypeOf source Is String OrElse Not Data.GH_Path.TryParse(CStr(source), path) Then Return False
+      Value = path
       Return True
     End Function
   End Class

@@ -44,6 +44,12 @@ Namespace Grasshopper.Kernel
     Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
     Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
     Function AppendMenuItems(menu As Windows.Forms.ToolStripDropDown) As Boolean
+    ReadOnly Property Attributes As IGH_Attributes
+  End Interface
+
+  ''' <summary>The on-canvas look of an object.</summary>
+  Public Interface IGH_Attributes
+    Sub ExpireLayout()
   End Interface
 
   Public Interface IGH_ActiveObject
@@ -111,6 +117,12 @@ Namespace Grasshopper.Kernel
       End Get
     End Property
 
+    Protected Overridable ReadOnly Property HelpDescription As String
+      Get
+        Return Description
+      End Get
+    End Property
+
     Public ReadOnly Property Icon_24x24 As Bitmap
       Get
         Return Icon
@@ -118,6 +130,25 @@ Namespace Grasshopper.Kernel
     End Property
 
     Public Event ObjectChanged As GH_ObjectChangedEventHandler Implements IGH_DocumentObject.ObjectChanged
+
+    ''' <summary>Raises ObjectChanged when the nickname really changes.</summary>
+    Public Overrides Property NickName As String
+      Get
+        Return MyBase.NickName
+      End Get
+      Set(value As String)
+        If value = MyBase.NickName Then Return
+        MyBase.NickName = value
+        OnObjectChanged(GH_ObjectEventType.NickName)
+      End Set
+    End Property
+
+    ''' <summary>Nothing until the object is placed on a canvas.</summary>
+    Public Overridable ReadOnly Property Attributes As IGH_Attributes Implements IGH_DocumentObject.Attributes
+
+    ''' <summary>Drops the cached icon so that it is drawn anew; the stand-in caches none.</summary>
+    Public Sub DestroyIconCache()
+    End Sub
 
     Protected Sub OnObjectChanged(type As GH_ObjectEventType)
       RaiseEvent ObjectChanged(Me, New GH_ObjectChangedEventArgs(type))
@@ -378,6 +409,13 @@ Namespace Grasshopper.Kernel.Parameters
     Inherits GH_Param(Of GH_String)
     Public Sub New()
       MyBase.New("Text", "Txt", "Contains a collection of text fragments", "Params", "Primitive", GH_ParamAccess.item)
+    End Sub
+  End Class
+
+  Public Class Param_StructurePath
+    Inherits GH_Param(Of GH_StructurePath)
+    Public Sub New()
+      MyBase.New("Path", "P", "Contains a collection of data tree paths", "Params", "Primitive", GH_ParamAccess.item)
     End Sub
   End Class
 

@@ -31,16 +31,32 @@ Namespace Grasshopper.Kernel
         If replacement IsNot Nothing Then Exit For
       Next
       If replacement Is Nothing Then Return Nothing
-      Swap(component.Params.Input, replacement.Params.Input)
-      Swap(component.Params.Output, replacement.Params.Output)
+      SwapComponents(component, replacement)
       Return replacement
     End Function
 
-    Private Shared Sub Swap(old As List(Of IGH_Param), target As List(Of IGH_Param))
-      If target.Count > old.Count Then target.RemoveRange(old.Count, target.Count - old.Count)
-      For i As Integer = 0 To target.Count - 1
-        DirectCast(target(i), IGH_ParamData).TakeOver(old(i))
+    ''' <summary>Hands the old component's parameters to the replacement: a parameter both have
+    ''' takes over the old one's wires and data, one the old component had beyond the
+    ''' replacement's moves over, and one the old component lacked is removed.</summary>
+    Public Shared Function SwapComponents(component As IGH_Component, replacement As IGH_Component) As Boolean
+      Dim server = replacement.Params
+      For Each side In {True, False}
+        Dim old = If(side, component.Params.Input, component.Params.Output)
+        Dim target = If(side, server.Input, server.Output)
+        While target.Count > old.Count
+          If side Then server.UnregisterInputParameter(target(target.Count - 1)) Else server.UnregisterOutputParameter(target(target.Count - 1))
+        End While
+        For i As Integer = 0 To old.Count - 1
+          If i < target.Count Then
+            DirectCast(target(i), IGH_ParamData).TakeOver(old(i))
+          ElseIf side Then
+            server.RegisterInputParam(old(i))
+          Else
+            server.RegisterOutputParam(old(i))
+          End If
+        Next
       Next
-    End Sub
+      Return True
+    End Function
   End Class
 End Namespace

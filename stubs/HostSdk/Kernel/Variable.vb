@@ -12,6 +12,7 @@ Namespace Grasshopper.Kernel
 
   Public Enum GH_ObjectEventType
     NickName
+    NickNameAccepted
     Sources
   End Enum
 
