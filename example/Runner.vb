@@ -127,13 +127,30 @@ Public NotInheritable Class Runner
       End If
       source.PersistentData.EnsurePath(path)
       If text.Length = 0 Then Continue For
-      For Each item In text.Split(";"c)
+      For Each item In SplitItems(text)
         source.PersistentData.Append(ReadItem(item, input.Type Is GetType(IGH_Goo)), path)
       Next
     Next
     input.AddSource(source)
     m_sources.Add(source)
   End Sub
+
+  ''' <summary>Splits at the semicolons that stand outside braces and brackets, so that a path
+  ''' such as Path:{0;1} stays one item.</summary>
+  Private Shared Function SplitItems(text As String) As List(Of String)
+    Dim items As New List(Of String)
+    Dim depth As Integer = 0, start As Integer = 0
+    For i As Integer = 0 To text.Length - 1
+      Select Case text(i)
+        Case "{"c, "["c : depth += 1
+        Case "}"c, "]"c : depth -= 1
+        Case ";"c
+          If depth = 0 Then items.Add(text.Substring(start, i - start)) : start = i + 1
+      End Select
+    Next
+    items.Add(text.Substring(start))
+    Return items
+  End Function
 
   ''' <summary>Adds an input to a variable-parameter component the way the host's zoom buttons
   ''' do, at the end, and names it.</summary>

@@ -120,6 +120,7 @@ Namespace ArrayComponents
             index = GH_MathUtil.WrapInteger(index, L.Count + 1)
             i_in(r) = index
           Else
+            If index < 0 Then AddRuntimeMessage(GH_RuntimeMessageLevel.Error, "Negative indices are not allowed") : Return
             EnsureIndex(L, i_in(r))
           End If
         End If

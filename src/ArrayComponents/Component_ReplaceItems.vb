@@ -122,6 +122,7 @@ Namespace ArrayComponents
         If index < 0 OrElse index >= L.Count Then
           If wrap = False Then
             AddRuntimeMessage(GH_RuntimeMessageLevel.Error, String.Format("Index [{0}] out of range", index))
+            Continue For
           Else
             index = GH_MathUtil.WrapInteger(index, L.Count)
           End If

@@ -421,7 +421,7 @@ Namespace Grasshopper.Kernel
       Dim b As IList = CurrentBranch(Inputs(index))
       If b Is Nothing OrElse b.Count = 0 Then Return False
       Dim goo = DirectCast(b(Math.Min(m_item, b.Count - 1)), IGH_Goo)
-      Dim value As T
+      Dim value As T = Nothing
       If Not GH_GooTypes.Cast(goo, value) Then Return False
       destination = value
       Return True
@@ -431,7 +431,7 @@ Namespace Grasshopper.Kernel
       Dim b As IList = CurrentBranch(Inputs(index))
       If b Is Nothing OrElse b.Count = 0 Then Return False
       For Each goo As IGH_Goo In b
-        Dim value As T
+        Dim value As T = Nothing
         If GH_GooTypes.Cast(goo, value) OrElse Not GetType(T).IsValueType Then list.Add(value)
       Next
       Return True
@@ -445,7 +445,7 @@ Namespace Grasshopper.Kernel
       For b As Integer = 0 To source.PathCount - 1
         Dim list = tree.EnsurePath(source.Paths(b))
         For Each goo As IGH_Goo In source.Branch(b)
-          Dim value As T
+          Dim value As T = Nothing
           GH_GooTypes.Cast(goo, value)
           list.Add(value)
         Next
