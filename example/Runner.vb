@@ -112,7 +112,8 @@ Public NotInheritable Class Runner
 
   ''' <summary>Wires the values into an input from a source parameter that holds them.</summary>
   Private Sub Wire(component As IGH_Component, name As String, values As String)
-    Dim input = component.Params.Input.FirstOrDefault(Function(p) p.NickName = name)
+    ' Where several inputs share the nickname, the one whose Name is the same text wins.
+    Dim input = component.Params.Input.Where(Function(p) p.NickName = name).OrderBy(Function(p) If(p.Name = name, 0, 1)).FirstOrDefault()
     If input Is Nothing Then input = component.Params.Input.FirstOrDefault(Function(p) p.Name = name)
     If input Is Nothing Then input = AddInput(component, name)
     Dim source As New Param_GenericObject()

@@ -262,6 +262,10 @@ Namespace Grasshopper.Kernel
         Return Add(New Param_Number(), name, nickname, description, access)
       End Function
 
+      Public Function AddColourParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Colour(), name, nickname, description, access)
+      End Function
+
       Public Function AddPathParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
         Return Add(New Param_StructurePath(), name, nickname, description, access)
       End Function
@@ -319,6 +323,10 @@ Namespace Grasshopper.Kernel
 
       Public Overloads Function AddIntegerParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Integer) As Integer
         Return Add(New Param_Integer(), name, nickname, description, access, [default])
+      End Function
+
+      Public Overloads Function AddColourParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Drawing.Color) As Integer
+        Return Add(New Param_Colour(), name, nickname, description, access, [default])
       End Function
 
       Public Overloads Function AddNumberParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Double) As Integer

@@ -160,7 +160,7 @@ Namespace Grasshopper.Kernel.Types
     Public MustOverride Function QC_Type() As GH_QuickCastType Implements IGH_QuickCast.QC_Type
 
     Public Overrides Function CastFrom(source As Object) As Boolean
-      Dim raw As Object = If(TypeOf source Is IGH_Goo, DirectCast(source, IGH_Goo).ScriptVariable(), source)
+      Dim raw As Object = GH_GooTypes.Normalize(If(TypeOf source Is IGH_Goo, DirectCast(source, IGH_Goo).ScriptVariable(), source))
       If raw Is Nothing Then Return False
       Dim v As T
       If TypeOf raw Is String AndAlso GetType(T) IsNot GetType(String) Then
@@ -314,9 +314,22 @@ Namespace Grasshopper.Kernel.Types
       Return DirectCast(Activator.CreateInstance(goo), IGH_Goo)
     End Function
 
+    ''' <summary>Other numeric types as Integer where they are whole and fit, else as Double.</summary>
+    Friend Shared Function Normalize(raw As Object) As Object
+      Select Case Type.GetTypeCode(If(raw Is Nothing, Nothing, raw.GetType()))
+        Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16
+          Return System.Convert.ToInt32(raw)
+        Case TypeCode.Int64, TypeCode.UInt32, TypeCode.UInt64, TypeCode.Single, TypeCode.Decimal
+          Return System.Convert.ToDouble(raw)
+        Case Else
+          Return raw
+      End Select
+    End Function
+
     ''' <summary>Wraps a raw value in its goo; goo passes through.</summary>
     Friend Shared Function Wrap(data As Object) As IGH_Goo
       If data Is Nothing OrElse TypeOf data Is IGH_Goo Then Return DirectCast(data, IGH_Goo)
+      data = Normalize(data)
       Dim goo As IGH_Goo = Create(data.GetType())
       If goo Is Nothing OrElse Not goo.CastFrom(data) Then Throw New InvalidCastException("No data type wraps " & data.GetType().Name)
       Return goo
@@ -547,6 +560,28 @@ Namespace Grasshopper.Kernel.Types
       If Not TypeOf source Is String OrElse Not Data.GH_Path.TryParse(CStr(source), path) Then Return False
       Value = path
       Return True
+    End Function
+  End Class
+
+  ''' <summary>A shaded material, printed with its colours, shine and transparency.</summary>
+  Public Class GH_Material
+    Inherits GH_Goo(Of Rhino.Display.DisplayMaterial)
+    Public Sub New()
+    End Sub
+    Public Sub New(value As Rhino.Display.DisplayMaterial)
+      MyBase.New(value)
+    End Sub
+    Public Overrides ReadOnly Property TypeName As String
+      Get
+        Return "Material"
+      End Get
+    End Property
+    Public Overrides Function ToString() As String
+      Dim m = Value
+      If m Is Nothing Then Return "<null>"
+      Dim text As Func(Of Color, String) = Function(c) New GH_Colour(c).ToString()
+      Return String.Format(CultureInfo.InvariantCulture, "Diffuse {0}; Specular {1}; Ambient {2}; Emission {3}; Shine {4}; Transparency {5}",
+                           text(m.Diffuse), text(m.Specular), text(m.Ambient), text(m.Emission), m.Shine, m.Transparency)
     End Function
   End Class
 

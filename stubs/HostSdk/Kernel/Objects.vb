@@ -419,6 +419,20 @@ Namespace Grasshopper.Kernel.Parameters
     End Sub
   End Class
 
+  Public Class Param_Colour
+    Inherits GH_Param(Of GH_Colour)
+    Public Sub New()
+      MyBase.New("Colour", "Col", "Contains a collection of colours", "Params", "Primitive", GH_ParamAccess.item)
+    End Sub
+  End Class
+
+  Public Class Param_OGLShader
+    Inherits GH_Param(Of GH_Material)
+    Public Sub New()
+      MyBase.New("Shader", "Shd", "Contains a collection of materials", "Params", "Primitive", GH_ParamAccess.item)
+    End Sub
+  End Class
+
   Public Class Param_Culture
     Inherits GH_Param(Of GH_Culture)
     Public Sub New()
