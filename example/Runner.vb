@@ -4,7 +4,10 @@ Imports System.Globalization
 Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
+Imports System.Drawing
 Imports GH_IO.Serialization
+Imports Grasshopper.GUI
+Imports Grasshopper.GUI.Canvas
 Imports Grasshopper.Kernel
 Imports Grasshopper.Kernel.Data
 Imports Grasshopper.Kernel.Parameters
@@ -19,7 +22,8 @@ End Module
 Public NotInheritable Class Runner
   Private ReadOnly m_out As TextWriter
   Private ReadOnly m_plugin As Assembly = Assembly.Load("MathComponents")
-  Private ReadOnly m_sources As New List(Of IGH_Param)
+  Private ReadOnly m_document As New GH_Document()
+  Private m_render As String
 
   Private Sub New(out As TextWriter)
     m_out = out
@@ -30,14 +34,14 @@ Public NotInheritable Class Runner
   Public Shared Function Execute(args As String(), out As TextWriter) As Integer
     Try
       Return New Runner(out).Run(args)
-    Catch ex As ArgumentException
+    Catch ex As Exception
       out.WriteLine(ex.Message)
       Return 1
     End Try
   End Function
 
   Private Function Run(args As String()) As Integer
-    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--add-output INDEX] [--reload] [--upgrade] | --list")
+    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--add-output INDEX] [--dblclick X,Y[=TEXT]] [--render FILE.png] [--reload] [--upgrade] | --list")
     Dim objects = m_plugin.GetTypes().
       Where(Function(t) t.IsPublic AndAlso Not t.IsAbstract AndAlso GetType(IGH_DocumentObject).IsAssignableFrom(t) AndAlso t.GetConstructor(Type.EmptyTypes) IsNot Nothing).
       Select(Function(t) DirectCast(Activator.CreateInstance(t), IGH_DocumentObject)).ToList()
@@ -49,6 +53,7 @@ Public NotInheritable Class Runner
     End If
 
     Dim obj As IGH_DocumentObject = Find(objects, args(0))
+    m_document.AddObject(obj, False)
     Dim upgrading As Boolean = False
     Dim chunk As New GH_LooseChunk("Object")
     Dim wires As New List(Of String)
@@ -60,21 +65,29 @@ Public NotInheritable Class Runner
         If value Is Nothing Then Throw New ArgumentException(arg & " needs a value")
         i += 1
       End If
+      i += 1
       Select Case arg
         Case "--upgrade" : upgrading = True
         Case "--reload" : obj = Reload(obj)
         Case "--init" : DirectCast(obj, IGH_InitCodeAware).SetInitCode(value)
         Case "--menu" : ClickMenu(obj, value)
+        Case "--dblclick" : DoubleClick(obj, value)
+        Case "--render" : m_render = value
         Case "--add-output" : AddOutput(DirectCast(obj, IGH_Component), Integer.Parse(value, CultureInfo.InvariantCulture))
         Case "--read"
-          If Not value.Contains("=") Then Throw New ArgumentException("--read takes KEY=VALUE")
-          chunk.SetItem(value.Substring(0, value.IndexOf("="c)), value.Substring(value.IndexOf("="c) + 1))
+          ' Every --read value goes into one chunk, which the object reads once.
+          If chunk Is Nothing Then Continue While
+          For k As Integer = 2 To args.Length - 1
+            If args(k - 1) <> "--read" Then Continue For
+            If Not args(k).Contains("=") Then Throw New ArgumentException("--read takes KEY=VALUE")
+            chunk.SetItem(args(k).Substring(0, args(k).IndexOf("="c)), args(k).Substring(args(k).IndexOf("="c) + 1))
+          Next
           obj.Read(chunk)
+          chunk = Nothing
         Case Else
           If arg.StartsWith("--") OrElse Not arg.Contains("=") Then Throw New ArgumentException("Unknown argument: " & arg)
           wires.Add(arg)
       End Select
-      i += 1
     End While
     For Each w In wires
       Dim at = w.IndexOf("="c)
@@ -83,12 +96,9 @@ Public NotInheritable Class Runner
     If upgrading Then obj = Upgrade(obj)
 
     Dim component = DirectCast(obj, GH_Component)
-    For Each s In m_sources
-      s.CollectData()
-    Next
-    component.CollectData()
-    component.ComputeData()
+    m_document.NewSolution()
     Print(component)
+    If m_render IsNot Nothing Then Render(obj, m_render)
     Return 0
   End Function
 
@@ -129,11 +139,11 @@ Public NotInheritable Class Runner
       source.PersistentData.EnsurePath(path)
       If text.Length = 0 Then Continue For
       For Each item In SplitItems(text)
-        source.PersistentData.Append(ReadItem(item, input.Type Is GetType(IGH_Goo)), path)
+        source.PersistentData.Append(ReadItem(item, input.Type Is GetType(IGH_Goo) OrElse input.Type.Assembly Is m_plugin), path)
       Next
     Next
+    m_document.AddObject(source, False)
     input.AddSource(source)
-    m_sources.Add(source)
   End Sub
 
   ''' <summary>Splits at the semicolons that stand outside braces and brackets, so that a path
@@ -182,7 +192,8 @@ Public NotInheritable Class Runner
     component.Params.OnParametersChanged()
   End Sub
 
-  ''' <summary>Clicks a context-menu item, or types VALUE into the text box under it (TEXT=VALUE).</summary>
+  ''' <summary>Clicks a context-menu item, or types VALUE into the text box under it, or into the
+  ''' dialog it opens (TEXT=VALUE).</summary>
   Private Sub ClickMenu(obj As IGH_DocumentObject, text As String)
     Dim menu As New ToolStripDropDown()
     obj.AppendMenuItems(menu)
@@ -194,12 +205,12 @@ Public NotInheritable Class Runner
     End If
     If item Is Nothing Then Throw New ArgumentException(String.Format("{0} has no menu item {1}", obj.Name, text))
     If Not item.Enabled Then Throw New ArgumentException(String.Format("The menu item {0} is disabled", item.Text))
-    If typed Is Nothing Then
-      item.PerformClick()
+    Dim box = item.DropDownItems.OfType(Of ToolStripTextBox)().FirstOrDefault()
+    If typed Is Nothing OrElse box Is Nothing Then
+      ' An item that opens a dialog gets VALUE typed into it.
+      Answering(typed, AddressOf item.PerformClick)
       Return
     End If
-    Dim box = item.DropDownItems.OfType(Of ToolStripTextBox)().FirstOrDefault()
-    If box Is Nothing Then Throw New ArgumentException(String.Format("The menu item {0} has no text box", item.Text))
     box.Text = typed
     GetType(ToolStripTextBox).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
   End Sub
@@ -213,17 +224,80 @@ Public NotInheritable Class Runner
     Return Nothing
   End Function
 
+  ''' <summary>The object's attributes, laid out with its pivot at 0,0.</summary>
+  Private Shared Function LaidOut(obj As IGH_DocumentObject) As IGH_Attributes
+    If obj.Attributes Is Nothing Then obj.CreateAttributes()
+    obj.Attributes.PerformLayout()
+    Return obj.Attributes
+  End Function
+
+  Private Shared Function ReadPoint(text As String) As PointF
+    Dim xy = text.Split(","c)
+    If xy.Length <> 2 Then Throw New ArgumentException("A point is written X,Y: " & text)
+    Return New PointF(Single.Parse(xy(0), CultureInfo.InvariantCulture), Single.Parse(xy(1), CultureInfo.InvariantCulture))
+  End Function
+
+  ''' <summary>Double-clicks the object at X,Y; a dialog that opens is answered (see Answering).</summary>
+  Private Sub DoubleClick(obj As IGH_DocumentObject, value As String)
+    Dim typed As String = Nothing
+    If value.Contains("=") Then typed = value.Substring(value.IndexOf("="c) + 1) : value = value.Substring(0, value.IndexOf("="c))
+    Answering(typed, Sub() LaidOut(obj).RespondToMouseDoubleClick(New GH_Canvas(), New GH_CanvasMouseEvent(ReadPoint(value), MouseButtons.Left)))
+  End Sub
+
+  ''' <summary>Runs a gesture. A modal dialog that it opens gets the typed text in its text box and
+  ''' is accepted; without typed text it is cancelled.</summary>
+  Private Shared Sub Answering(typed As String, gesture As Action)
+    Dim answer As EventHandler = Nothing
+    answer = Sub()
+               Dim dialog = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Modal)
+               If dialog Is Nothing Then Return
+               RemoveHandler Application.Idle, answer
+               Dim box = Descendants(dialog).OfType(Of TextBox)().FirstOrDefault()
+               If typed IsNot Nothing AndAlso box IsNot Nothing Then box.Text = typed
+               dialog.DialogResult = If(typed Is Nothing, DialogResult.Cancel, DialogResult.OK)
+             End Sub
+    AddHandler Application.Idle, answer
+    gesture()
+    RemoveHandler Application.Idle, answer
+  End Sub
+
+  Private Shared Iterator Function Descendants(control As Control) As IEnumerable(Of Control)
+    For Each child As Control In control.Controls
+      Yield child
+      For Each inner In Descendants(child)
+        Yield inner
+      Next
+    Next
+  End Function
+
+  ''' <summary>Lays the object out and draws it into a PNG file.</summary>
+  Private Sub Render(obj As IGH_DocumentObject, file As String)
+    Dim bounds = LaidOut(obj).Bounds
+    Using bitmap As New Bitmap(CInt(bounds.Width) + 20, CInt(bounds.Height) + 40), g = Graphics.FromImage(bitmap)
+      g.Clear(Color.White)
+      g.TranslateTransform(10 - bounds.X, 10 - bounds.Y)
+      Dim canvas As New GH_Canvas(g)
+      obj.Attributes.RenderToCanvas(canvas, GH_CanvasChannel.Wires)
+      obj.Attributes.RenderToCanvas(canvas, GH_CanvasChannel.Objects)
+      bitmap.Save(file, Imaging.ImageFormat.Png)
+    End Using
+    m_out.WriteLine(String.Format(CultureInfo.InvariantCulture, "Rendered {0}: bounds {1},{2} {3}x{4}", file, bounds.X, bounds.Y, bounds.Width, bounds.Height))
+  End Sub
+
   ''' <summary>Saves the object and opens it again: Write, then Read into a fresh instance.</summary>
   Private Function Reload(obj As IGH_DocumentObject) As IGH_DocumentObject
     Dim chunk As New GH_LooseChunk("Object")
     obj.Write(chunk)
     Dim fresh = DirectCast(Activator.CreateInstance(obj.GetType()), IGH_DocumentObject)
     fresh.Read(chunk)
+    m_document.RemoveObject(obj, False)
+    m_document.AddObject(fresh, False)
     Return fresh
   End Function
 
   ''' <summary>One item: a TypeName: prefix casts through that type; items for a generic input
-  ''' are read as Integer, Number or Boolean where they parse, else Text.</summary>
+  ''' (or one of the plug-in's own data types) are read as Integer, Number or Boolean where they
+  ''' parse, else Text.</summary>
   Private Function ReadItem(text As String, generic As Boolean) As IGH_Goo
     If text = "<null>" Then Return Nothing
     Dim colon = text.IndexOf(":"c)
@@ -251,8 +325,10 @@ Public NotInheritable Class Runner
     For Each t In m_plugin.GetTypes().Where(Function(x) Not x.IsAbstract AndAlso GetType(IGH_UpgradeObject).IsAssignableFrom(x))
       Dim upgrader = DirectCast(Activator.CreateInstance(t), IGH_UpgradeObject)
       If upgrader.UpgradeFrom <> obj.ComponentGuid Then Continue For
-      Dim result = upgrader.Upgrade(obj, New GH_Document())
+      Dim result = upgrader.Upgrade(obj, m_document)
       If result Is Nothing Then Throw New ArgumentException("The upgrade of " & obj.Name & " failed")
+      m_document.RemoveObject(obj, False)
+      m_document.AddObject(result, False)
       m_out.WriteLine("Upgraded to {0}", ClassName(result))
       Return result
     Next

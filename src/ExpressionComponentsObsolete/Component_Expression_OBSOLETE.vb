@@ -410,6 +410,8 @@ Namespace ExpressionComponentsObsolete
       For i As Integer = 0 To chars.GetUpperBound(0)
         Dim v = Nothing
         DA.GetData(i + 1, v)
+        ' A generic input hands out its data wrapped; ObjectToVariant takes the value inside.
+        If TypeOf v Is Types.IGH_Goo Then v = DirectCast(v, Types.IGH_Goo).ScriptVariable()
         Variables.Add(ObjectToVariant(v))
       Next
 

@@ -8,6 +8,14 @@ Namespace Rhino
     Public Shared Function IsValidDouble(x As Double) As Boolean
       Return x <> UnsetValue AndAlso Not Double.IsNaN(x) AndAlso Not Double.IsInfinity(x)
     End Function
+
+    Public Shared Function ToRadians(degrees As Double) As Double
+      Return degrees * Math.PI / 180.0
+    End Function
+
+    Public Shared Function ToDegrees(radians As Double) As Double
+      Return radians * 180.0 / Math.PI
+    End Function
   End Class
 End Namespace
 
@@ -79,6 +87,17 @@ Namespace Rhino.Geometry
         Return IsValid AndAlso m_t0 = m_t1
       End Get
     End Property
+
+    ''' <summary>Swaps the ends of a decreasing interval.</summary>
+    Public Sub MakeIncreasing()
+      If m_t0 > m_t1 Then Reverse()
+    End Sub
+
+    ''' <summary>[a, b] becomes [-b, -a].</summary>
+    Public Sub Reverse()
+      Dim t As Double = m_t0
+      m_t0 = -m_t1 : m_t1 = -t
+    End Sub
 
     Public Function ParameterAt(t As Double) As Double
       Return m_t0 + t * (m_t1 - m_t0)
@@ -185,6 +204,30 @@ Namespace Rhino.Geometry
       Return New Point3d(a.X - b.X, a.Y - b.Y, a.Z - b.Z)
     End Operator
 
+    Public Shared Operator +(a As Point3d, b As Point3d) As Point3d
+      Return New Point3d(a.X + b.X, a.Y + b.Y, a.Z + b.Z)
+    End Operator
+
+    Public Shared Operator +(a As Point3d, b As Vector3d) As Point3d
+      Return New Point3d(a.X + b.X, a.Y + b.Y, a.Z + b.Z)
+    End Operator
+
+    Public Shared Operator +(a As Vector3d, b As Point3d) As Point3d
+      Return b + a
+    End Operator
+
+    Public Shared Operator *(a As Point3d, f As Double) As Point3d
+      Return New Point3d(a.X * f, a.Y * f, a.Z * f)
+    End Operator
+
+    Public Shared Operator *(f As Double, a As Point3d) As Point3d
+      Return a * f
+    End Operator
+
+    Public Shared Operator /(a As Point3d, f As Double) As Point3d
+      Return New Point3d(a.X / f, a.Y / f, a.Z / f)
+    End Operator
+
 
 
     Public Overrides Function ToString() As String
@@ -199,6 +242,10 @@ Namespace Rhino.Geometry
 
     Public Sub New(x As Double, y As Double, z As Double)
       Me.X = x : Me.Y = y : Me.Z = z
+    End Sub
+
+    Public Sub New(p As Point3d)
+      Me.New(p.X, p.Y, p.Z)
     End Sub
 
     Public Shared ReadOnly Property Zero As Vector3d
@@ -223,6 +270,27 @@ Namespace Rhino.Geometry
       Return New Vector3d(a.X - b.X, a.Y - b.Y, a.Z - b.Z)
     End Operator
 
+    Public Shared Operator +(a As Vector3d, b As Vector3d) As Vector3d
+      Return New Vector3d(a.X + b.X, a.Y + b.Y, a.Z + b.Z)
+    End Operator
+
+    ''' <summary>The dot product.</summary>
+    Public Shared Operator *(a As Vector3d, b As Vector3d) As Double
+      Return a.X * b.X + a.Y * b.Y + a.Z * b.Z
+    End Operator
+
+    Public Shared Operator *(a As Vector3d, f As Double) As Vector3d
+      Return New Vector3d(a.X * f, a.Y * f, a.Z * f)
+    End Operator
+
+    Public Shared Operator *(f As Double, a As Vector3d) As Vector3d
+      Return a * f
+    End Operator
+
+    Public Shared Operator /(a As Vector3d, f As Double) As Vector3d
+      Return New Vector3d(a.X / f, a.Y / f, a.Z / f)
+    End Operator
+
 
 
 
@@ -230,6 +298,16 @@ Namespace Rhino.Geometry
     Public Overrides Function ToString() As String
       Return String.Format(CultureInfo.InvariantCulture, "{{{0}, {1}, {2}}}", X, Y, Z)
     End Function
+  End Structure
+
+  Public Structure Plane
+    Public Sub New(origin As Point3d, xDirection As Vector3d, yDirection As Vector3d)
+      Me.Origin = origin : XAxis = xDirection : YAxis = yDirection
+    End Sub
+
+    Public Property Origin As Point3d
+    Public Property XAxis As Vector3d
+    Public Property YAxis As Vector3d
   End Structure
 
   ''' <summary>A dense matrix of doubles, indexed by row and column.</summary>

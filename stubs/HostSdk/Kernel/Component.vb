@@ -9,8 +9,14 @@ Namespace Grasshopper.Kernel
     ReadOnly Property Params As GH_ComponentParamServer
   End Interface
 
+  Public Interface IGH_PreviewObject
+    Property Hidden As Boolean
+  End Interface
+
   ''' <summary>The inputs and outputs of a component; it relays their changes as its events.</summary>
   Public Class GH_ComponentParamServer
+    Implements IEnumerable(Of IGH_Param)
+
     Public ReadOnly Property Input As New List(Of IGH_Param)
     Public ReadOnly Property Output As New List(Of IGH_Param)
 
@@ -44,6 +50,15 @@ Namespace Grasshopper.Kernel
     Public Function UnregisterOutputParameter(param As IGH_Param) As Boolean
       RemoveHandler param.ObjectChanged, AddressOf ParamChanged
       Return Output.Remove(param)
+    End Function
+
+    ''' <summary>The inputs, then the outputs.</summary>
+    Public Function GetEnumerator() As IEnumerator(Of IGH_Param) Implements IEnumerable(Of IGH_Param).GetEnumerator
+      Return Input.Concat(Output).GetEnumerator()
+    End Function
+
+    Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
+      Return GetEnumerator()
     End Function
 
     ''' <summary>Tells the host that parameters were added or removed; it lays the object out again.</summary>
@@ -95,7 +110,7 @@ Namespace Grasshopper.Kernel
 
   Public MustInherit Class GH_Component
     Inherits GH_ActiveObject
-    Implements IGH_Component
+    Implements IGH_Component, IGH_PreviewObject
 
     Private ReadOnly m_params As New GH_ComponentParamServer()
 
@@ -114,7 +129,11 @@ Namespace Grasshopper.Kernel
     Public Property Message As String
 
     ''' <summary>Whether the component's preview is hidden.</summary>
-    Public Property Hidden As Boolean
+    Public Property Hidden As Boolean Implements IGH_PreviewObject.Hidden
+
+    Public Overrides Sub CreateAttributes()
+      m_attributes = New Attributes.GH_ComponentAttributes(Me)
+    End Sub
 
     ''' <summary>Writes the parameter layout, so that Read restores added and removed parameters.</summary>
     Public Overrides Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
@@ -184,10 +203,12 @@ Namespace Grasshopper.Kernel
       Return True
     End Function
 
+    ''' <summary>Clears the outputs; with recompute, the document the component is in solves again.</summary>
     Public Overrides Sub ExpireSolution(recompute As Boolean)
       For Each p As IGH_Param In m_params.Output
         p.VolatileData.Clear()
       Next
+      If recompute AndAlso m_document IsNot Nothing Then m_document.NewSolution()
     End Sub
 
     Public Overrides Sub CollectData()
@@ -327,6 +348,10 @@ Namespace Grasshopper.Kernel
 
       Public Overloads Function AddColourParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Drawing.Color) As Integer
         Return Add(New Param_Colour(), name, nickname, description, access, [default])
+      End Function
+
+      Public Overloads Function AddTextParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As String) As Integer
+        Return Add(New Param_String(), name, nickname, description, access, [default])
       End Function
 
       Public Overloads Function AddNumberParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Double) As Integer

@@ -168,6 +168,11 @@ Namespace Grasshopper.Kernel.Data
       Next
     End Sub
 
+    ''' <summary>The first item, or the first that is not Nothing.</summary>
+    Public Function FirstItem(ignoreNulls As Boolean) As T
+      Return FlattenData().FirstOrDefault(Function(x) Not ignoreNulls OrElse x IsNot Nothing)
+    End Function
+
     Public Function FlattenData() As List(Of T)
       Return m_data.Values.SelectMany(Function(b) b).ToList()
     End Function

@@ -17,8 +17,9 @@ Namespace Grasshopper.Kernel.Types
   End Interface
 
   Public Enum GH_QuickCastType
+    empty = -1
     [bool] = 0 : GH_QCT_boolean = 0
-    int = 1 : GH_QCT_int = 1
+    int = 1 : GH_QCT_int = 1 : uint = 1
     num = 2 : GH_QCT_number = 2
     complex = 3
     text = 4 : GH_QCT_text = 4
@@ -408,11 +409,18 @@ Namespace Grasshopper.Kernel.Types
 
   Public Class GH_Number
     Inherits GH_QuickCastGoo(Of Double)
+    Implements IComparable(Of GH_Number)
     Public Sub New()
     End Sub
     Public Sub New(value As Double)
       MyBase.New(value)
     End Sub
+    Public Function DuplicateNumber() As GH_Number
+      Return New GH_Number(Value)
+    End Function
+    Public Function CompareTo(other As GH_Number) As Integer Implements IComparable(Of GH_Number).CompareTo
+      Return Value.CompareTo(other.Value)
+    End Function
     Public Overrides ReadOnly Property IsValid As Boolean
       Get
         Return Rhino.RhinoMath.IsValidDouble(Value)
@@ -645,6 +653,40 @@ Namespace Grasshopper.Kernel.Types
           Dim v As Vector3d = CType(raw, Vector3d)
           result = New Point3d(v.X, v.Y, v.Z)
         Case TypeOf raw Is String AndAlso ParseTriple(CStr(raw), x, y, z) : result = New Point3d(x, y, z)
+        Case Else : Return False
+      End Select
+      Return True
+    End Function
+  End Class
+
+  Public Class GH_Vector
+    Inherits GH_QuickCastGoo(Of Vector3d)
+    Public Sub New()
+    End Sub
+    Public Sub New(value As Vector3d)
+      MyBase.New(value)
+    End Sub
+    Public Overrides ReadOnly Property IsValid As Boolean
+      Get
+        Return Value.IsValid
+      End Get
+    End Property
+    Public Overrides ReadOnly Property TypeName As String
+      Get
+        Return "Vector"
+      End Get
+    End Property
+    Public Overrides Function QC_Type() As GH_QuickCastType
+      Return GH_QuickCastType.vec
+    End Function
+    Protected Overrides Function Convert(raw As Object, ByRef result As Vector3d) As Boolean
+      Dim x, y, z As Double
+      Select Case True
+        Case TypeOf raw Is Vector3d : result = CType(raw, Vector3d)
+        Case TypeOf raw Is Point3d
+          Dim p As Point3d = CType(raw, Point3d)
+          result = New Vector3d(p.X, p.Y, p.Z)
+        Case TypeOf raw Is String AndAlso ParseTriple(CStr(raw), x, y, z) : result = New Vector3d(x, y, z)
         Case Else : Return False
       End Select
       Return True

@@ -44,17 +44,16 @@ Namespace Grasshopper.Kernel
     Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
     Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
     Function AppendMenuItems(menu As Windows.Forms.ToolStripDropDown) As Boolean
-    ReadOnly Property Attributes As IGH_Attributes
-  End Interface
-
-  ''' <summary>The on-canvas look of an object.</summary>
-  Public Interface IGH_Attributes
-    Sub ExpireLayout()
+    Property Attributes As IGH_Attributes
+    Sub CreateAttributes()
+    Function OnPingDocument() As GH_Document
   End Interface
 
   Public Interface IGH_ActiveObject
     Inherits IGH_DocumentObject
     Property MutableNickName As Boolean
+    Property Locked As Boolean
+    ReadOnly Property RuntimeMessageLevel As GH_RuntimeMessageLevel
     Sub AddRuntimeMessage(level As GH_RuntimeMessageLevel, text As String)
     Function RuntimeMessages(level As GH_RuntimeMessageLevel) As IList(Of String)
     Sub CollectData()
@@ -143,8 +142,31 @@ Namespace Grasshopper.Kernel
       End Set
     End Property
 
-    ''' <summary>Nothing until the object is placed on a canvas.</summary>
-    Public Overridable ReadOnly Property Attributes As IGH_Attributes Implements IGH_DocumentObject.Attributes
+    Protected m_attributes As IGH_Attributes
+    Friend m_document As GH_Document
+
+    ''' <summary>Nothing until the object is placed on a canvas (CreateAttributes).</summary>
+    Public Property Attributes As IGH_Attributes Implements IGH_DocumentObject.Attributes
+      Get
+        Return m_attributes
+      End Get
+      Set(value As IGH_Attributes)
+        m_attributes = value
+      End Set
+    End Property
+
+    Public Overridable Sub CreateAttributes() Implements IGH_DocumentObject.CreateAttributes
+      m_attributes = New GH_Attributes(Of IGH_DocumentObject)(Me)
+    End Sub
+
+    ''' <summary>The document the object is placed in; Nothing for a loose object.</summary>
+    Public Function OnPingDocument() As GH_Document Implements IGH_DocumentObject.OnPingDocument
+      Return m_document
+    End Function
+
+    ''' <summary>The host saves a backup of the document here; the stand-in keeps none.</summary>
+    Public Sub TriggerAutoSave()
+    End Sub
 
     ''' <summary>Drops the cached icon so that it is drawn anew; the stand-in caches none.</summary>
     Public Sub DestroyIconCache()
@@ -177,6 +199,10 @@ Namespace Grasshopper.Kernel
       Return Menu_AppendItem(menu, text, Nothing, True, False)
     End Function
 
+    Public Shared Function Menu_AppendItem(menu As ToolStripDropDown, text As String, click As EventHandler) As ToolStripMenuItem
+      Return Menu_AppendItem(menu, text, click, True, False)
+    End Function
+
     Public Shared Function Menu_AppendItem(menu As ToolStripDropDown, text As String, click As EventHandler, enabled As Boolean, checked As Boolean) As ToolStripMenuItem
       Dim item As New ToolStripMenuItem(text) With {.Enabled = enabled, .Checked = checked}
       If click IsNot Nothing Then AddHandler item.Click, click
@@ -205,6 +231,7 @@ Namespace Grasshopper.Kernel
     End Sub
 
     Public Property MutableNickName As Boolean = True Implements IGH_ActiveObject.MutableNickName
+    Public Property Locked As Boolean Implements IGH_ActiveObject.Locked
 
     Public Sub AddRuntimeMessage(level As GH_RuntimeMessageLevel, text As String) Implements IGH_ActiveObject.AddRuntimeMessage
       m_messages.Add(New KeyValuePair(Of GH_RuntimeMessageLevel, String)(level, text))
@@ -214,7 +241,7 @@ Namespace Grasshopper.Kernel
       Return m_messages.Where(Function(m) m.Key = level).Select(Function(m) m.Value).ToList()
     End Function
 
-    Public ReadOnly Property RuntimeMessageLevel As GH_RuntimeMessageLevel
+    Public ReadOnly Property RuntimeMessageLevel As GH_RuntimeMessageLevel Implements IGH_ActiveObject.RuntimeMessageLevel
       Get
         Return If(m_messages.Count = 0, GH_RuntimeMessageLevel.Blank, m_messages.Max(Function(m) m.Key))
       End Get

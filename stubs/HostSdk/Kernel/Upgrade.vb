@@ -1,6 +1,36 @@
 ' Stand-in for the host SDK: documents and component upgrades, written from this project's calls.
 Namespace Grasshopper.Kernel
+  ''' <summary>The objects placed together; a solution collects and solves them in order.</summary>
   Public Class GH_Document
+    Private ReadOnly m_objects As New List(Of IGH_DocumentObject)
+
+    Public Function AddObject(obj As IGH_DocumentObject, update As Boolean) As Boolean
+      m_objects.Add(obj)
+      DirectCast(obj, GH_DocumentObject).m_document = Me
+      If update Then NewSolution()
+      Return True
+    End Function
+
+    Public Function RemoveObject(obj As IGH_DocumentObject, update As Boolean) As Boolean
+      If Not m_objects.Remove(obj) Then Return False
+      If update Then NewSolution()
+      Return True
+    End Function
+
+    ''' <summary>Loose parameters collect their data first, then each component solves.</summary>
+    Public Sub NewSolution()
+      For Each obj In m_objects.OfType(Of IGH_Param)()
+        obj.CollectData()
+      Next
+      For Each obj In m_objects.OfType(Of IGH_Component)()
+        obj.CollectData()
+        obj.ComputeData()
+      Next
+    End Sub
+
+    Public Function CreateExpressionParser() As Expressions.GH_ExpressionParser
+      Return New Expressions.GH_ExpressionParser()
+    End Function
   End Class
 
   Public Interface IGH_UpgradeObject

@@ -3,30 +3,25 @@
 Namespace Grasshopper
   Public NotInheritable Class CentralSettings
     ''' <summary>How much the icons may show; the stand-in shows everything.</summary>
-    Public Shared ReadOnly Property PruderyLevel As GUI.GH_PruderyFilter = GUI.GH_PruderyFilter.Everything
+    Public Shared ReadOnly Property PruderyLevel As GUI.GH_PruderyFilter = GUI.GH_PruderyFilter.adults_only
     Public Shared Event PruderyLevelChanged As EventHandler
   End Class
 
   Public NotInheritable Class Instances
     ''' <summary>The canvas being shown; Nothing in a program without a window.</summary>
     Public Shared Property ActiveCanvas As GUI.Canvas.GH_Canvas
+
+    ''' <summary>The main window; Nothing in a program without one, so dialogs have no owner.</summary>
+    Public Shared ReadOnly Property DocumentEditor As Windows.Forms.Form
   End Class
 End Namespace
 
 Namespace Grasshopper.GUI
   Public Enum GH_PruderyFilter
-    Clean
-    Moderate
-    Everything
+    kid_safe = 0 : Clean = 0
+    all_ages = 1
+    adults_only = 2 : Everything = 2
   End Enum
-End Namespace
-
-Namespace Grasshopper.GUI.Canvas
-  ''' <summary>The surface objects are drawn on.</summary>
-  Public Class GH_Canvas
-    Public Sub ScheduleRegen(delay As Integer)
-    End Sub
-  End Class
 End Namespace
 
 Namespace Grasshopper.Kernel

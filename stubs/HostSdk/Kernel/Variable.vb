@@ -60,6 +60,39 @@ Namespace Grasshopper.Kernel
     Sub ManagerConstructed(side As GH_VarParamSide, manager As Grasshopper.GUI.GH_VariableParameterManager)
   End Interface
 
+  ''' <summary>Hands out names from a pool of characters: A, B, … Z, then AA, AB, …, each put
+  ''' into the format mask ({0} by default).</summary>
+  Public Class GH_StringPattern
+    Private ReadOnly m_pool As String
+    Private m_index As Integer
+
+    Public Sub New(pool As String)
+      m_pool = pool
+    End Sub
+
+    ''' <summary>The stand-in makes each name as it is asked for, so the expected count is not needed.</summary>
+    Public Sub New(pool As String, count As Integer)
+      Me.New(pool)
+    End Sub
+
+    Public Property FormatMask As String = "{0}"
+
+    Public Sub Reset()
+      m_index = 0
+    End Sub
+
+    Public Function [Next]() As String
+      Dim name As String = String.Empty
+      Dim k As Integer = m_index
+      Do
+        name = m_pool(k Mod m_pool.Length) & name
+        k = k \ m_pool.Length - 1
+      Loop While k >= 0
+      m_index += 1
+      Return String.Format(FormatMask, name)
+    End Function
+  End Class
+
   Public Class GH_VarParamEventArgs
     Inherits EventArgs
     Public Sub New(side As GH_VarParamSide, index As Integer)
@@ -73,6 +106,8 @@ End Namespace
 Namespace Grasshopper.GUI
   ''' <summary>The host's editor of an older variable-parameter component.</summary>
   Public Class GH_VariableParameterManager
+    ''' <summary>Names the parameters the manager adds.</summary>
+    Public Property NameConstructor As Kernel.GH_StringPattern
   End Class
 
   ''' <summary>A text box in a context menu, as its key handlers see it.</summary>
