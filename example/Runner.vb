@@ -41,7 +41,7 @@ Public NotInheritable Class Runner
   End Function
 
   Private Function Run(args As String()) As Integer
-    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--add-output INDEX] [--dblclick X,Y[=TEXT]] [--render FILE.png] [--reload] [--upgrade] | --list")
+    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--add-output INDEX] [--dblclick X,Y[=TEXT]] [--render FILE.png] [--degrees NICK] [--reload] [--upgrade] | --list")
     Dim objects = m_plugin.GetTypes().
       Where(Function(t) t.IsPublic AndAlso Not t.IsAbstract AndAlso GetType(IGH_DocumentObject).IsAssignableFrom(t) AndAlso t.GetConstructor(Type.EmptyTypes) IsNot Nothing).
       Select(Function(t) DirectCast(Activator.CreateInstance(t), IGH_DocumentObject)).ToList()
@@ -72,6 +72,7 @@ Public NotInheritable Class Runner
         Case "--init" : DirectCast(obj, IGH_InitCodeAware).SetInitCode(value)
         Case "--menu" : ClickMenu(obj, value)
         Case "--dblclick" : DoubleClick(obj, value)
+        Case "--degrees" : Degrees(DirectCast(obj, IGH_Component), value)
         Case "--render" : m_render = value
         Case "--add-output" : AddOutput(DirectCast(obj, IGH_Component), Integer.Parse(value, CultureInfo.InvariantCulture))
         Case "--read"
@@ -163,6 +164,13 @@ Public NotInheritable Class Runner
     Return items
   End Function
 
+  ''' <summary>Switches an angle input to degrees, as its Degrees toggle does.</summary>
+  Private Sub Degrees(component As IGH_Component, name As String)
+    Dim input = TryCast(component.Params.Input.FirstOrDefault(Function(p) p.NickName = name OrElse p.Name = name), Param_GenericObject)
+    If input Is Nothing OrElse Not input.AngleParameter Then Throw New ArgumentException(String.Format("{0} has no angle input {1}", component.Name, name))
+    input.UseDegrees = True
+  End Sub
+
   ''' <summary>Adds an input to a variable-parameter component the way the host's zoom buttons
   ''' do, at the end, and names it.</summary>
   Private Function AddInput(component As IGH_Component, name As String) As IGH_Param
@@ -175,7 +183,7 @@ Public NotInheritable Class Runner
     ElseIf older IsNot Nothing AndAlso older.IsInputVariable Then
       param = older.ConstructVariable(New GH_VarParamEventArgs(GH_VarParamSide.Input, index))
     End If
-    If param Is Nothing Then Throw New ArgumentException(String.Format("{0} has no input {1}", component.Name, name))
+    If param Is Nothing Then Throw New ArgumentException(String.Format("{0} has no input {1}; its inputs: {2}", component.Name, name, String.Join(", ", component.Params.Input.Select(Function(p) p.NickName))))
     If param.MutableNickName Then param.NickName = name
     component.Params.RegisterInputParam(param, index)
     If current IsNot Nothing Then current.VariableParameterMaintenance() Else older.ParametersModified(GH_VarParamSide.Input)

@@ -9,6 +9,11 @@ Public Module Harness
     Return out.ToString().Replace(vbCrLf, vbLf)
   End Function
 
+  ''' <summary>The items of the first output's first branch, as printed.</summary>
+  Public Function Items(printed As String) As String()
+    Return Items(printed, printed.Split(ChrW(10))(0).Split("("c).Last().TrimEnd(")"c))
+  End Function
+
   ''' <summary>The items of one output's first branch, as printed.</summary>
   Public Function Items(printed As String, output As String) As String()
     Dim lines = printed.Split(ChrW(10))

@@ -81,7 +81,7 @@ Public Class Operator_Power
         r1 ^= B
         g1 ^= B
         b1 ^= B
-        Return ColourComponents.ColourUtil.ColourFromARGB(a1 * 255, r1 * 255, g1 * 255, b1 * 255)
+        Return ColourComponents.ColourUtil.ColourFromARGB(a1, r1, g1, b1)
     End Function
 #End Region
 

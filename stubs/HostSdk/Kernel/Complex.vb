@@ -21,6 +21,12 @@ Namespace Grasshopper.Kernel.Types
       End Get
     End Property
 
+    Public Shared ReadOnly Property Zero As Complex
+      Get
+        Return New Complex(0.0, 0.0)
+      End Get
+    End Property
+
     Public Shared ReadOnly Property NaN As Complex
       Get
         Return New Complex(Double.NaN, Double.NaN)
@@ -133,6 +139,10 @@ Namespace Grasshopper.Kernel.Types
 
     Public Shared Operator /(a As Complex, b As Complex) As Complex
       Return New Complex(a.Value / b.Value)
+    End Operator
+
+    Public Shared Operator /(a As Complex, b As Double) As Complex
+      Return New Complex(a.Value / b)
     End Operator
 
     ''' <summary>Text such as 3-2i, the form that TryParse reads back.</summary>

@@ -135,8 +135,30 @@ Namespace Grasshopper.Kernel
       m_attributes = New Attributes.GH_ComponentAttributes(Me)
     End Sub
 
-    ''' <summary>Writes the parameter layout, so that Read restores added and removed parameters.</summary>
+    Private ReadOnly m_values As New SortedDictionary(Of String, Boolean)
+
+    ''' <summary>A named setting of the component; the default where it was never set.</summary>
+    Public Function GetValue(name As String, [default] As Boolean) As Boolean
+      Dim value As Boolean
+      Return If(m_values.TryGetValue(name, value), value, [default])
+    End Function
+
+    Public Sub SetValue(name As String, value As Boolean)
+      m_values(name) = value
+      ValuesChanged()
+    End Sub
+
+    ''' <summary>Called whenever a named setting is set or read back.</summary>
+    Protected Overridable Sub ValuesChanged()
+    End Sub
+
+    ''' <summary>Writes the named settings and the parameter layout, so that Read restores them
+    ''' and added and removed parameters.</summary>
     Public Overrides Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
+      writer.SetString("ValueNames", String.Join(";", m_values.Keys))
+      For Each pair In m_values
+        writer.SetBoolean("Value:" & pair.Key, pair.Value)
+      Next
       For Each side In {"Input", "Output"}
         Dim list = If(side = "Input", m_params.Input, m_params.Output)
         writer.SetInt32(side & "Count", list.Count)
@@ -154,6 +176,13 @@ Namespace Grasshopper.Kernel
     End Function
 
     Public Overrides Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
+      If reader.ItemExists("ValueNames") Then
+        m_values.Clear()
+        For Each key In reader.GetString("ValueNames").Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
+          m_values(key) = reader.GetBoolean("Value:" & key)
+        Next
+        ValuesChanged()
+      End If
       For Each side In {"Input", "Output"}
         If Not reader.ItemExists(side & "Count") Then Continue For
         Dim list = If(side = "Input", m_params.Input, m_params.Output)

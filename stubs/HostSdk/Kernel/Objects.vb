@@ -409,6 +409,12 @@ Namespace Grasshopper.Kernel.Parameters
     Public Sub New()
       MyBase.New("Data", "D", "Contains a collection of generic data", "Params", "Primitive", GH_ParamAccess.item)
     End Sub
+
+    ''' <summary>Whether the input takes angles, so that the user may switch it to degrees.</summary>
+    Public Property AngleParameter As Boolean
+
+    ''' <summary>Whether the user switched the angle input to degrees.</summary>
+    Public Property UseDegrees As Boolean
   End Class
 
   Public Class Param_Boolean
