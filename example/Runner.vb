@@ -41,7 +41,7 @@ Public NotInheritable Class Runner
   End Function
 
   Private Function Run(args As String()) As Integer
-    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--add-output INDEX] [--dblclick X,Y[=TEXT]] [--render FILE.png] [--degrees NICK] [--reload] [--upgrade] | --list")
+    If args.Length = 0 Then Throw New ArgumentException("Usage: Run OBJECT [INPUT=VALUES]... [--init CODE] [--menu TEXT[=VALUE]] [--read KEY=VALUE] [--add-output INDEX] [--click X,Y] [--drag X1,Y1:X2,Y2] [--dblclick X,Y[=TEXT]] [--render FILE.png] [--degrees NICK] [--reload] [--upgrade] | --list")
     Dim objects = m_plugin.GetTypes().
       Where(Function(t) t.IsPublic AndAlso Not t.IsAbstract AndAlso GetType(IGH_DocumentObject).IsAssignableFrom(t) AndAlso t.GetConstructor(Type.EmptyTypes) IsNot Nothing).
       Select(Function(t) DirectCast(Activator.CreateInstance(t), IGH_DocumentObject)).ToList()
@@ -72,6 +72,8 @@ Public NotInheritable Class Runner
         Case "--init" : DirectCast(obj, IGH_InitCodeAware).SetInitCode(value)
         Case "--menu" : ClickMenu(obj, value)
         Case "--dblclick" : DoubleClick(obj, value)
+        Case "--click" : Mouse(obj, value, value)
+        Case "--drag" : Mouse(obj, value.Split(":"c)(0), value.Split(":"c).Last())
         Case "--degrees" : Degrees(DirectCast(obj, IGH_Component), value)
         Case "--render" : m_render = value
         Case "--add-output" : AddOutput(DirectCast(obj, IGH_Component), Integer.Parse(value, CultureInfo.InvariantCulture))
@@ -96,9 +98,8 @@ Public NotInheritable Class Runner
     Next
     If upgrading Then obj = Upgrade(obj)
 
-    Dim component = DirectCast(obj, GH_Component)
     m_document.NewSolution()
-    Print(component)
+    Print(obj)
     If m_render IsNot Nothing Then Render(obj, m_render)
     Return 0
   End Function
@@ -245,6 +246,21 @@ Public NotInheritable Class Runner
     Return New PointF(Single.Parse(xy(0), CultureInfo.InvariantCulture), Single.Parse(xy(1), CultureInfo.InvariantCulture))
   End Function
 
+  ''' <summary>Presses the left button at one point, moves the mouse to the other in ten steps
+  ''' with the button held, and releases it there (a click where the points are the same).</summary>
+  Private Shared Sub Mouse(obj As IGH_DocumentObject, down As String, up As String)
+    Dim attributes = LaidOut(obj)
+    Dim canvas As New GH_Canvas()
+    Dim a = ReadPoint(down), b = ReadPoint(up)
+    attributes.RespondToMouseDown(canvas, New GH_CanvasMouseEvent(a, MouseButtons.Left))
+    If a <> b Then
+      For k As Integer = 1 To 10
+        attributes.RespondToMouseMove(canvas, New GH_CanvasMouseEvent(New PointF(a.X + (b.X - a.X) * k / 10.0F, a.Y + (b.Y - a.Y) * k / 10.0F), MouseButtons.Left))
+      Next
+    End If
+    attributes.RespondToMouseUp(canvas, New GH_CanvasMouseEvent(b, MouseButtons.Left))
+  End Sub
+
   ''' <summary>Double-clicks the object at X,Y; a dialog that opens is answered (see Answering).</summary>
   Private Sub DoubleClick(obj As IGH_DocumentObject, value As String)
     Dim typed As String = Nothing
@@ -343,8 +359,12 @@ Public NotInheritable Class Runner
     Throw New ArgumentException("No upgrade exists for " & ClassName(obj))
   End Function
 
-  Private Sub Print(component As GH_Component)
-    For Each p In component.Params.Output
+  ''' <summary>Prints the outputs (a parameter object: its own data), the runtime messages and
+  ''' the Message.</summary>
+  Private Sub Print(obj As IGH_DocumentObject)
+    Dim component = TryCast(obj, GH_Component)
+    Dim outputs = If(component Is Nothing, {DirectCast(obj, IGH_Param)}.ToList(), component.Params.Output)
+    For Each p In outputs
       m_out.WriteLine("{0} ({1})", p.Name, p.NickName)
       Dim tree = p.VolatileData
       For b As Integer = 0 To tree.PathCount - 1
@@ -354,13 +374,14 @@ Public NotInheritable Class Runner
         Next
       Next
     Next
-    For Each o As IGH_ActiveObject In component.Params.Input.Cast(Of IGH_ActiveObject)().Concat({component})
+    Dim sources = If(component Is Nothing, {DirectCast(obj, IGH_ActiveObject)}, component.Params.Input.Cast(Of IGH_ActiveObject)().Concat({component}))
+    For Each o As IGH_ActiveObject In sources
       For Each level In {GH_RuntimeMessageLevel.Error, GH_RuntimeMessageLevel.Warning, GH_RuntimeMessageLevel.Remark}
         For Each message In o.RuntimeMessages(level)
           m_out.WriteLine("{0}: {1}", level, message)
         Next
       Next
     Next
-    If Not String.IsNullOrEmpty(component.Message) Then m_out.WriteLine("Message: " & component.Message)
+    If component IsNot Nothing AndAlso Not String.IsNullOrEmpty(component.Message) Then m_out.WriteLine("Message: " & component.Message)
   End Sub
 End Class

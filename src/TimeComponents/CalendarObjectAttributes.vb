@@ -250,7 +250,7 @@ Namespace TimeComponents
       startYear = Math.Max(startYear, 1)
 
       Dim rec = New List(Of DateBox)
-      For year = startYear To startYear + 100
+      For year As Integer = startYear To startYear + 100
         If (year < 1) Then Continue For
         If (year > MaximumYear) Then Exit For
 
@@ -272,7 +272,7 @@ Namespace TimeComponents
       Dim reticle = MonthReticle
 
       Dim rec = New List(Of DateBox)
-      For month = 1 To 12
+      For month As Integer = 1 To 12
 
         Dim rect = MonthFrame(month)
         If (rect.Right < stripBounds.Left) Then Continue For

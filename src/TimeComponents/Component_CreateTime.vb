@@ -62,6 +62,7 @@ Public Class Component_CreateTime
 
         If ticks < 0 Then
             AddRuntimeMessage(GH_RuntimeMessageLevel.Error, "The total number of hours, minutes and seconds must add up to a positive time")
+            Return
         End If
 
         Dim result As DateTime = GH_Convert.CreatePureTime(hours, minutes, seconds)

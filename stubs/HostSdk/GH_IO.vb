@@ -6,6 +6,8 @@ Namespace GH_IO.Serialization
     Sub SetInt32(name As String, value As Integer)
     Sub SetString(name As String, value As String)
     Sub SetBoolean(name As String, value As Boolean)
+    Sub SetDate(name As String, value As DateTime)
+    Sub SetDecimal(name As String, value As Decimal)
   End Interface
 
   Public Interface GH_IReader
@@ -13,6 +15,8 @@ Namespace GH_IO.Serialization
     Function GetInt32(name As String) As Integer
     Function GetString(name As String) As String
     Function GetBoolean(name As String) As Boolean
+    Function GetDate(name As String) As DateTime
+    Function GetDecimal(name As String) As Decimal
     Function TryGetString(name As String, ByRef value As String) As Boolean
     Function TryGetBoolean(name As String, ByRef value As Boolean) As Boolean
     Function TryGetInt32(name As String, ByRef value As Integer) As Boolean
@@ -46,6 +50,22 @@ Namespace GH_IO.Serialization
     Public Sub SetBoolean(name As String, value As Boolean) Implements GH_IWriter.SetBoolean
       SetItem(name, value)
     End Sub
+
+    Public Sub SetDate(name As String, value As DateTime) Implements GH_IWriter.SetDate
+      SetItem(name, value)
+    End Sub
+
+    Public Sub SetDecimal(name As String, value As Decimal) Implements GH_IWriter.SetDecimal
+      SetItem(name, value)
+    End Sub
+
+    Public Function GetDate(name As String) As DateTime Implements GH_IReader.GetDate
+      Return GetItem(Of DateTime)(name)
+    End Function
+
+    Public Function GetDecimal(name As String) As Decimal Implements GH_IReader.GetDecimal
+      Return GetItem(Of Decimal)(name)
+    End Function
 
     Public Function ItemExists(name As String) As Boolean Implements GH_IReader.ItemExists
       Return m_items.ContainsKey(name)

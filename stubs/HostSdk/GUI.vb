@@ -30,6 +30,51 @@ Namespace Grasshopper.GUI
   End Class
 
   Public NotInheritable Class GH_GraphicsUtil
+    Public Shared Function Distance(a As PointF, b As PointF) As Double
+      Return Math.Sqrt((a.X - b.X) ^ 2 + (a.Y - b.Y) ^ 2)
+    End Function
+
+    Public Shared Function BoxClosestPoint(point As PointF, box As RectangleF) As PointF
+      Return New PointF(Math.Max(box.Left, Math.Min(box.Right, point.X)), Math.Max(box.Top, Math.Min(box.Bottom, point.Y)))
+    End Function
+
+    ''' <summary>A soft shadow: lines fading out from the edge over size units.</summary>
+    Public Shared Sub ShadowVertical(graphics As Graphics, x As Single, y0 As Single, y1 As Single, size As Integer, rightSide As Boolean, alpha As Integer)
+      For i As Integer = 0 To size - 1
+        Using pen As New Pen(Color.FromArgb(alpha * (size - i) \ size, Color.Black))
+          Dim xi = If(rightSide, x + i, x - i)
+          graphics.DrawLine(pen, xi, y0, xi, y1)
+        End Using
+      Next
+    End Sub
+
+    Public Shared Sub ShadowHorizontal(graphics As Graphics, x0 As Single, x1 As Single, y As Single, size As Integer, below As Boolean, alpha As Integer)
+      For i As Integer = 0 To size - 1
+        Using pen As New Pen(Color.FromArgb(alpha * (size - i) \ size, Color.Black))
+          Dim yi = If(below, y + i, y - i)
+          graphics.DrawLine(pen, x0, yi, x1, yi)
+        End Using
+      Next
+    End Sub
+
+    Public Shared Sub ShadowRectangle(graphics As Graphics, rectangle As Rectangle, radius As Integer, alpha As Integer)
+      ShadowRectangle(graphics, rectangle, radius, Color.FromArgb(alpha, Color.Black))
+    End Sub
+
+    Public Shared Sub ShadowRectangle(graphics As Graphics, rectangle As Rectangle, radius As Integer, colour As Color)
+      For i As Integer = 1 To radius
+        Using pen As New Pen(Color.FromArgb(colour.A * (radius - i + 1) \ (radius + 1), colour))
+          graphics.DrawRectangle(pen, rectangle.X - i, rectangle.Y - i, rectangle.Width + 2 * i, rectangle.Height + 2 * i)
+        End Using
+      Next
+    End Sub
+
+    Public Shared Sub RenderCenteredText(graphics As Graphics, text As String, font As Font, colour As Color, point As PointF)
+      Using brush As New SolidBrush(colour)
+        graphics.DrawString(text, font, brush, point, GH_TextRenderingConstants.CenterCenter)
+      End Using
+    End Sub
+
     ''' <summary>v0 at t0 or below, v1 at t1 or above, linear between.</summary>
     Public Shared Function BlendInteger(t0 As Double, t1 As Double, v0 As Integer, v1 As Integer, t As Double) As Integer
       If t <= t0 Then Return v0
@@ -104,6 +149,63 @@ Namespace Grasshopper.GUI.Canvas
     [Error]
   End Enum
 
+  Public Enum GH_AnimationPhase
+    Running
+    Finished
+  End Enum
+
+  Public NotInheritable Class GH_Animator
+    Public Shared Function InterpolateDecimal(a As Decimal, b As Decimal, t As Double) As Decimal
+      Return a + (b - a) * CDec(t)
+    End Function
+  End Class
+
+  ''' <summary>A value that moves from start to end over the duration, timed by the clock.</summary>
+  Public Class GH_Animator(Of T)
+    Public Delegate Function Interpolate(a As T, b As T, fraction As Double) As T
+
+    Private ReadOnly m_start, m_end As T
+    Private ReadOnly m_duration As TimeSpan
+    Private ReadOnly m_interpolate As Interpolate
+    Private ReadOnly m_clock As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+
+    Public Sub New(start As T, [end] As T, duration As TimeSpan, interpolator As Interpolate)
+      m_start = start : m_end = [end] : m_duration = duration : m_interpolate = interpolator
+    End Sub
+
+    Public ReadOnly Property Phase As GH_AnimationPhase
+      Get
+        Return If(m_clock.Elapsed >= m_duration, GH_AnimationPhase.Finished, GH_AnimationPhase.Running)
+      End Get
+    End Property
+
+    Public Function CurrentValue() As T
+      Return m_interpolate(m_start, m_end, Math.Min(1.0, m_clock.Elapsed.TotalMilliseconds / Math.Max(1.0, m_duration.TotalMilliseconds)))
+    End Function
+  End Class
+
+  ''' <summary>Follows the mouse around a pivot and counts the turns it makes, clockwise on the
+  ''' screen positive.</summary>
+  Public Class GH_RotationalTuningData(Of T)
+    Private m_last As PointF
+
+    Public Sub New(initialValue As T, pivot As PointF, start As PointF)
+      Me.InitialValue = initialValue : Me.Pivot = pivot : m_last = start
+    End Sub
+
+    Public ReadOnly Property InitialValue As T
+    Public Property Pivot As PointF
+    Public ReadOnly Property TotalTurns As Double
+
+    Public Sub AddFrame(point As PointF)
+      Dim delta = Math.Atan2(point.Y - Pivot.Y, point.X - Pivot.X) - Math.Atan2(m_last.Y - Pivot.Y, m_last.X - Pivot.X)
+      If delta > Math.PI Then delta -= 2 * Math.PI
+      If delta <= -Math.PI Then delta += 2 * Math.PI
+      _TotalTurns += delta / (2 * Math.PI)
+      m_last = point
+    End Sub
+  End Class
+
   Public Class GH_Viewport
     Public Property Zoom As Single = 1.0F
 
@@ -133,6 +235,15 @@ Namespace Grasshopper.GUI.Canvas
     Public ReadOnly Property Graphics As Graphics
     Public ReadOnly Property Viewport As New GH_Viewport()
 
+    ''' <summary>The alpha of details that fade out at low zoom; at the stand-in's zoom of one, opaque.</summary>
+    Public Shared ReadOnly Property ZoomFadeLow As Integer = 255
+
+    ''' <summary>The object the mouse is captured by.</summary>
+    Public Property ActiveObject As Object
+
+    ''' <summary>The gesture in progress, such as panning.</summary>
+    Public Property ActiveInteraction As Object
+
     ''' <summary>The host redraws after the delay; the stand-in's canvas is drawn on request.</summary>
     Public Sub ScheduleRegen(delay As Integer)
     End Sub
@@ -149,6 +260,10 @@ Namespace Grasshopper.GUI.Canvas
     Public ReadOnly Property Fill As Color
     Public ReadOnly Property Edge As Color
     Public ReadOnly Property Text As Color
+
+    Public Function CreateBrush(box As RectangleF, zoom As Single) As Brush
+      Return New SolidBrush(Fill)
+    End Function
   End Class
 
   Public NotInheritable Class GH_Skin
@@ -159,6 +274,24 @@ Namespace Grasshopper.GUI.Canvas
   End Class
 
   Public Class GH_CapsuleRenderEngine
+    Private ReadOnly m_box As RectangleF
+
+    Friend Sub New(box As RectangleF)
+      m_box = box
+    End Sub
+
+    ''' <summary>Writes the message under the capsule.</summary>
+    Public Sub RenderMessage(graphics As Graphics, message As String, style As GH_PaletteStyle)
+      Using brush As New SolidBrush(style.Text)
+        graphics.DrawString(message, Kernel.GH_FontServer.Standard, brush, New RectangleF(m_box.X, m_box.Bottom, m_box.Width, 16), GUI.GH_TextRenderingConstants.CenterCenter)
+      End Using
+    End Sub
+
+    Public Shared Sub RenderOutputGrip(graphics As Graphics, zoom As Single, grip As PointF, connected As Boolean)
+      graphics.FillEllipse(Brushes.White, grip.X - 3, grip.Y - 3, 6, 6)
+      graphics.DrawEllipse(Pens.Black, grip.X - 3, grip.Y - 3, 6, 6)
+    End Sub
+
     Public Shared Function GetImpliedStyle(palette As GH_Palette, selected As Boolean, locked As Boolean, hidden As Boolean) As GH_PaletteStyle
       If selected Then Return GH_Skin.palette_normal_selected
       Select Case palette
@@ -185,6 +318,16 @@ Namespace Grasshopper.GUI.Canvas
     End Function
 
     Public ReadOnly Property Palette As GH_Palette
+
+    Public ReadOnly Property RenderEngine As GH_CapsuleRenderEngine
+      Get
+        Return New GH_CapsuleRenderEngine(m_box)
+      End Get
+    End Property
+
+    Public Sub AddOutputGrip(grip As PointF)
+      m_grips.Add(grip)
+    End Sub
 
     Public Sub AddInputGrip(y As Single)
       m_grips.Add(New PointF(m_box.Left, y))
@@ -214,9 +357,19 @@ Namespace Grasshopper.GUI.Canvas
   End Class
 End Namespace
 
+Namespace Grasshopper.GUI.Canvas.Interaction
+  ''' <summary>Panning the canvas with the mouse.</summary>
+  Public Class GH_PanInteraction
+    Public Sub New(canvas As GH_Canvas, e As GUI.GH_CanvasMouseEvent)
+    End Sub
+  End Class
+End Namespace
+
 Namespace Grasshopper.Kernel
   Public NotInheritable Class GH_FontServer
     Public Shared ReadOnly Property Standard As New Font(FontFamily.GenericSansSerif, 8.0F)
+    Public Shared ReadOnly Property StandardBold As New Font(FontFamily.GenericSansSerif, 8.0F, FontStyle.Bold)
+    Public Shared ReadOnly Property StandardItalic As New Font(FontFamily.GenericSansSerif, 8.0F, FontStyle.Italic)
     Public Shared ReadOnly Property Console As New Font(FontFamily.GenericMonospace, 8.0F)
 
     Public Shared Function StringWidth(text As String, font As Font) As Integer

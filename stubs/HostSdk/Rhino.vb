@@ -254,6 +254,22 @@ Namespace Rhino.Geometry
       End Get
     End Property
 
+    Public Shared ReadOnly Property XAxis As Vector3d
+      Get
+        Return New Vector3d(1, 0, 0)
+      End Get
+    End Property
+
+    Public Shared ReadOnly Property YAxis As Vector3d
+      Get
+        Return New Vector3d(0, 1, 0)
+      End Get
+    End Property
+
+    Public Shared Operator -(a As Vector3d) As Vector3d
+      Return New Vector3d(-a.X, -a.Y, -a.Z)
+    End Operator
+
     Public ReadOnly Property Length As Double
       Get
         Return Math.Sqrt(X * X + Y * Y + Z * Z)
@@ -308,6 +324,45 @@ Namespace Rhino.Geometry
     Public Property Origin As Point3d
     Public Property XAxis As Vector3d
     Public Property YAxis As Vector3d
+  End Structure
+
+  ''' <summary>A circle in a plane: PointAt(t) lies at angle t from the plane's X axis towards
+  ''' its Y axis.</summary>
+  Public Structure Circle
+    Private ReadOnly m_plane As Plane
+
+    Public Sub New(plane As Plane, radius As Double)
+      m_plane = plane : Me.Radius = radius
+    End Sub
+
+    Public Property Radius As Double
+
+    Public ReadOnly Property Center As Point3d
+      Get
+        Return m_plane.Origin
+      End Get
+    End Property
+
+    Public Function PointAt(t As Double) As Point3d
+      Return Center + (m_plane.XAxis * Math.Cos(t) + m_plane.YAxis * Math.Sin(t)) * Radius
+    End Function
+  End Structure
+
+  Public Structure Line
+    Public Sub New(from As Point3d, [to] As Point3d)
+      Me.From = from : Me.To = [to]
+    End Sub
+
+    Public Property From As Point3d
+    Public Property [To] As Point3d
+
+    ''' <summary>The distance from the point to the line, or to the segment between its ends.</summary>
+    Public Function DistanceTo(point As Point3d, limitToFiniteSegment As Boolean) As Double
+      Dim d = [To] - From, length2 = d * d
+      Dim t = If(length2 = 0, 0.0, ((point - From) * d) / length2)
+      If limitToFiniteSegment Then t = Math.Max(0.0, Math.Min(1.0, t))
+      Return point.DistanceTo(From + d * t)
+    End Function
   End Structure
 
   ''' <summary>A dense matrix of doubles, indexed by row and column.</summary>

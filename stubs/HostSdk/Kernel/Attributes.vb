@@ -5,6 +5,11 @@ Imports Grasshopper.GUI
 Imports Grasshopper.GUI.Canvas
 
 Namespace Grasshopper.Kernel
+  Public Enum GH_PickBox
+    Inclusive
+    Crossing
+  End Enum
+
   ''' <summary>The on-canvas look of an object.</summary>
   Public Interface IGH_Attributes
     Property Pivot As PointF
@@ -44,6 +49,28 @@ Namespace Grasshopper.Kernel
         Return New PointF(Bounds.Right, Bounds.Top + 0.5F * Bounds.Height)
       End Get
     End Property
+
+    Public Overridable ReadOnly Property AllowMessageBalloon As Boolean = True
+    Public Overridable ReadOnly Property HasInputGrip As Boolean = True
+    Public Overridable ReadOnly Property HasOutputGrip As Boolean = True
+
+    Public Overridable Function IsPickRegion(point As PointF) As Boolean
+      Return Bounds.Contains(point)
+    End Function
+
+    ''' <summary>Inclusive: the box holds all of the object; Crossing: it touches it.</summary>
+    Public Overridable Function IsPickRegion(box As RectangleF, method As GH_PickBox) As Boolean
+      If method = GH_PickBox.Inclusive Then Return box.Contains(Bounds)
+      Return box.IntersectsWith(Bounds)
+    End Function
+
+    Public Overridable Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
+      Return True
+    End Function
+
+    Public Overridable Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
+      Return True
+    End Function
 
     Public Sub ExpireLayout() Implements IGH_Attributes.ExpireLayout
     End Sub
@@ -93,6 +120,10 @@ Namespace Grasshopper.Kernel
     End Function
 
     Public Overridable Function RespondToMouseDoubleClick(sender As GH_Canvas, e As GH_CanvasMouseEvent) As GH_ObjectResponse Implements IGH_Attributes.RespondToMouseDoubleClick
+      Return GH_ObjectResponse.Ignore
+    End Function
+
+    Public Overridable Function RespondToKeyDown(sender As GH_Canvas, e As Windows.Forms.KeyEventArgs) As GH_ObjectResponse
       Return GH_ObjectResponse.Ignore
     End Function
   End Class

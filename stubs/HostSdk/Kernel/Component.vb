@@ -316,6 +316,10 @@ Namespace Grasshopper.Kernel
         Return Add(New Param_Colour(), name, nickname, description, access)
       End Function
 
+      Public Function AddTimeParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
+        Return Add(New Param_Time(), name, nickname, description, access)
+      End Function
+
       Public Function AddPathParameter(name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
         Return Add(New Param_StructurePath(), name, nickname, description, access)
       End Function
@@ -373,6 +377,10 @@ Namespace Grasshopper.Kernel
 
       Public Overloads Function AddIntegerParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Integer) As Integer
         Return Add(New Param_Integer(), name, nickname, description, access, [default])
+      End Function
+
+      Public Overloads Function AddTimeParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As DateTime) As Integer
+        Return Add(New Param_Time(), name, nickname, description, access, [default])
       End Function
 
       Public Overloads Function AddColourParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Drawing.Color) As Integer

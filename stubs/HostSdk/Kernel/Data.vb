@@ -157,6 +157,11 @@ Namespace Grasshopper.Kernel.Data
       EnsurePath(path).Add(data)
     End Sub
 
+    ''' <summary>Appends to the last branch, or to {0} in an empty tree.</summary>
+    Public Sub Append(data As T)
+      Append(data, If(m_data.Count = 0, New GH_Path(0), m_data.Keys(m_data.Count - 1)))
+    End Sub
+
     Public Sub AppendRange(data As IEnumerable(Of T), path As GH_Path)
       EnsurePath(path).AddRange(data)
     End Sub

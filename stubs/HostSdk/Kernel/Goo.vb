@@ -571,6 +571,39 @@ Namespace Grasshopper.Kernel.Types
     End Function
   End Class
 
+  ''' <summary>A date and time, printed and parsed as 2024-02-29 13:45:00. Text with a time alone
+  ''' (13:45) reads as a pure time, with a date alone (2024-02-29) as a pure date.</summary>
+  Public Class GH_Time
+    Inherits GH_Goo(Of DateTime)
+    Public Sub New()
+    End Sub
+    Public Sub New(value As DateTime)
+      MyBase.New(value)
+    End Sub
+    Public Overrides ReadOnly Property TypeName As String
+      Get
+        Return "Time"
+      End Get
+    End Property
+    Public Overrides Function ToString() As String
+      Return Value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
+    End Function
+    Public Overrides Function CastFrom(source As Object) As Boolean
+      If TypeOf source Is IGH_Goo Then source = DirectCast(source, IGH_Goo).ScriptVariable()
+      If TypeOf source Is DateTime Then Value = CDate(source) : Return True
+      Dim d As DateTime
+      If Not TypeOf source Is String OrElse Not DateTime.TryParse(CStr(source), CultureInfo.InvariantCulture, DateTimeStyles.NoCurrentDateDefault, d) Then Return False
+      If d.Date = DateTime.MinValue.Date AndAlso Not CStr(source).Contains("-") Then
+        Value = GH_Convert.CreatePureTime(d)
+      ElseIf Not CStr(source).Contains(":") Then
+        Value = GH_Convert.CreatePureDate(d)
+      Else
+        Value = d
+      End If
+      Return True
+    End Function
+  End Class
+
   ''' <summary>A shaded material, printed with its colours, shine and transparency.</summary>
   Public Class GH_Material
     Inherits GH_Goo(Of Rhino.Display.DisplayMaterial)

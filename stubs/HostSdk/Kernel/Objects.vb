@@ -58,6 +58,7 @@ Namespace Grasshopper.Kernel
     Function RuntimeMessages(level As GH_RuntimeMessageLevel) As IList(Of String)
     Sub CollectData()
     Sub ComputeData()
+    Sub ExpireSolution(recompute As Boolean)
   End Interface
 
   Public Interface IGH_Param
@@ -203,12 +204,25 @@ Namespace Grasshopper.Kernel
       Return Menu_AppendItem(menu, text, click, True, False)
     End Function
 
+    Public Shared Function Menu_AppendItem(menu As ToolStripDropDown, text As String, click As EventHandler, enabled As Boolean) As ToolStripMenuItem
+      Return Menu_AppendItem(menu, text, click, enabled, False)
+    End Function
+
     Public Shared Function Menu_AppendItem(menu As ToolStripDropDown, text As String, click As EventHandler, enabled As Boolean, checked As Boolean) As ToolStripMenuItem
       Dim item As New ToolStripMenuItem(text) With {.Enabled = enabled, .Checked = checked}
       If click IsNot Nothing Then AddHandler item.Click, click
       menu.Items.Add(item)
       Return item
     End Function
+
+    Public Shared Sub Menu_AppendSeparator(menu As ToolStripDropDown)
+      menu.Items.Add(New ToolStripSeparator())
+    End Sub
+
+    ''' <summary>The object's name at the top of its menu.</summary>
+    Public Sub Menu_AppendObjectName(menu As ToolStripDropDown)
+      menu.Items.Add(New ToolStripMenuItem(If(String.IsNullOrEmpty(NickName), Name, NickName)) With {.Enabled = False})
+    End Sub
 
     Public Shared Function Menu_AppendTextItem(menu As ToolStripDropDown, text As String, keydown As GUI.GH_MenuTextBox.KeyDownEventHandler, textchanged As GUI.GH_MenuTextBox.TextChangedEventHandler, lockOnFocus As Boolean) As ToolStripTextBox
       Dim box As New ToolStripTextBox() With {.Text = text}
@@ -252,7 +266,7 @@ Namespace Grasshopper.Kernel
     End Sub
 
     ''' <summary>Marks the solution out of date; the runner solves again when it needs the data.</summary>
-    Public Overridable Sub ExpireSolution(recompute As Boolean)
+    Public Overridable Sub ExpireSolution(recompute As Boolean) Implements IGH_ActiveObject.ExpireSolution
     End Sub
 
     Public MustOverride Sub CollectData() Implements IGH_ActiveObject.CollectData
@@ -449,6 +463,13 @@ Namespace Grasshopper.Kernel.Parameters
     Inherits GH_Param(Of GH_StructurePath)
     Public Sub New()
       MyBase.New("Path", "P", "Contains a collection of data tree paths", "Params", "Primitive", GH_ParamAccess.item)
+    End Sub
+  End Class
+
+  Public Class Param_Time
+    Inherits GH_Param(Of GH_Time)
+    Public Sub New()
+      MyBase.New("Time", "Time", "Contains a collection of dates and times", "Params", "Primitive", GH_ParamAccess.item)
     End Sub
   End Class
 

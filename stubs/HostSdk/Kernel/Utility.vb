@@ -11,6 +11,10 @@ Namespace Grasshopper
     ''' <summary>The canvas being shown; Nothing in a program without a window.</summary>
     Public Shared Property ActiveCanvas As GUI.Canvas.GH_Canvas
 
+    ''' <summary>Asks the canvas to redraw; the stand-in's canvas is drawn on request.</summary>
+    Public Shared Sub InvalidateCanvas()
+    End Sub
+
     ''' <summary>The main window; Nothing in a program without one, so dialogs have no owner.</summary>
     Public Shared ReadOnly Property DocumentEditor As Windows.Forms.Form
   End Class
