@@ -269,21 +269,28 @@ Namespace Grasshopper.Kernel
     End Sub
 
     Public MustInherit Class GH_ParamManager
-      Protected ReadOnly m_owner As GH_Component
+      Private ReadOnly m_owner As GH_Component
+      Private ReadOnly m_input As Boolean
 
-      Friend Sub New(owner As GH_Component)
-        m_owner = owner
+      Friend Sub New(owner As GH_Component, input As Boolean)
+        m_owner = owner : m_input = input
       End Sub
 
-      Protected MustOverride ReadOnly Property Side As List(Of IGH_Param)
+      Private ReadOnly Property Side As List(Of IGH_Param)
+        Get
+          Return If(m_input, m_owner.Params.Input, m_owner.Params.Output)
+        End Get
+      End Property
+
+      Private Sub Register(param As IGH_Param)
+        If m_input Then m_owner.Params.RegisterInputParam(param) Else m_owner.Params.RegisterOutputParam(param)
+      End Sub
 
       Public Function AddParameter(param As IGH_Param, name As String, nickname As String, description As String, access As GH_ParamAccess) As Integer
         param.Name = name : param.NickName = nickname : param.Description = description : param.Access = access
         Register(param)
         Return Side.Count - 1
       End Function
-
-      Protected MustOverride Sub Register(param As IGH_Param)
 
       Protected Function Add(param As IGH_Param, name As String, nickname As String, description As String, access As GH_ParamAccess, ParamArray defaults As Object()) As Integer
         If defaults.Length > 0 Then DirectCast(param, IGH_ParamData).SetPersistentData(defaults)
@@ -354,17 +361,7 @@ Namespace Grasshopper.Kernel
       Inherits GH_ParamManager
 
       Friend Sub New(owner As GH_Component)
-        MyBase.New(owner)
-      End Sub
-
-      Protected Overrides ReadOnly Property Side As List(Of IGH_Param)
-        Get
-          Return m_owner.Params.Input
-        End Get
-      End Property
-
-      Protected Overrides Sub Register(param As IGH_Param)
-        m_owner.Params.RegisterInputParam(param)
+        MyBase.New(owner, True)
       End Sub
 
       Public Function AddCultureParameter(name As String, nickname As String, description As String, access As GH_ParamAccess, [default] As Globalization.CultureInfo) As Integer
@@ -408,17 +405,7 @@ Namespace Grasshopper.Kernel
       Inherits GH_ParamManager
 
       Friend Sub New(owner As GH_Component)
-        MyBase.New(owner)
-      End Sub
-
-      Protected Overrides ReadOnly Property Side As List(Of IGH_Param)
-        Get
-          Return m_owner.Params.Output
-        End Get
-      End Property
-
-      Protected Overrides Sub Register(param As IGH_Param)
-        m_owner.Params.RegisterOutputParam(param)
+        MyBase.New(owner, False)
       End Sub
     End Class
   End Class

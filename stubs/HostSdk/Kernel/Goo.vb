@@ -279,9 +279,16 @@ Namespace Grasshopper.Kernel.Types
       Throw New InvalidOperationException(String.Format("{0} and {1} cannot be measured against each other", TypeName, other.QC_Type()))
     End Function
 
-    ''' <summary>Reads "x,y,z" with or without braces into three numbers.</summary>
-    Friend Shared Function ParseTriple(text As String, ByRef x As Double, ByRef y As Double, ByRef z As Double) As Boolean
-      Dim parts = text.Trim().TrimStart("{"c).TrimEnd("}"c).Split(","c)
+    ''' <summary>The coordinates of a point, a vector, or their text "x,y,z" with or without braces.</summary>
+    Friend Shared Function ReadTriple(raw As Object, ByRef x As Double, ByRef y As Double, ByRef z As Double) As Boolean
+      If TypeOf raw Is Point3d Then raw = New Vector3d(CType(raw, Point3d))
+      If TypeOf raw Is Vector3d Then
+        Dim v = CType(raw, Vector3d)
+        x = v.X : y = v.Y : z = v.Z
+        Return True
+      End If
+      If Not TypeOf raw Is String Then Return False
+      Dim parts = CStr(raw).Trim().TrimStart("{"c).TrimEnd("}"c).Split(","c)
       Return parts.Length = 3 AndAlso
         Double.TryParse(parts(0), NumberStyles.Float, CultureInfo.InvariantCulture, x) AndAlso
         Double.TryParse(parts(1), NumberStyles.Float, CultureInfo.InvariantCulture, y) AndAlso
@@ -680,14 +687,8 @@ Namespace Grasshopper.Kernel.Types
     End Function
     Protected Overrides Function Convert(raw As Object, ByRef result As Point3d) As Boolean
       Dim x, y, z As Double
-      Select Case True
-        Case TypeOf raw Is Point3d : result = CType(raw, Point3d)
-        Case TypeOf raw Is Vector3d
-          Dim v As Vector3d = CType(raw, Vector3d)
-          result = New Point3d(v.X, v.Y, v.Z)
-        Case TypeOf raw Is String AndAlso ParseTriple(CStr(raw), x, y, z) : result = New Point3d(x, y, z)
-        Case Else : Return False
-      End Select
+      If Not ReadTriple(raw, x, y, z) Then Return False
+      result = New Point3d(x, y, z)
       Return True
     End Function
   End Class
@@ -714,14 +715,8 @@ Namespace Grasshopper.Kernel.Types
     End Function
     Protected Overrides Function Convert(raw As Object, ByRef result As Vector3d) As Boolean
       Dim x, y, z As Double
-      Select Case True
-        Case TypeOf raw Is Vector3d : result = CType(raw, Vector3d)
-        Case TypeOf raw Is Point3d
-          Dim p As Point3d = CType(raw, Point3d)
-          result = New Vector3d(p.X, p.Y, p.Z)
-        Case TypeOf raw Is String AndAlso ParseTriple(CStr(raw), x, y, z) : result = New Vector3d(x, y, z)
-        Case Else : Return False
-      End Select
+      If Not ReadTriple(raw, x, y, z) Then Return False
+      result = New Vector3d(x, y, z)
       Return True
     End Function
   End Class
