@@ -10,7 +10,6 @@ Imports Grasshopper.Kernel.Expressions
 Namespace Grasshopper.GUI
   Public Class GH_TooltipDisplayEventArgs
     Inherits EventArgs
-    Public Property Title As String
     Public Property Description As String
   End Class
 

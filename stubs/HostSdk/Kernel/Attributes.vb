@@ -103,7 +103,6 @@ Namespace Grasshopper.Kernel
     End Sub
 
     Public Overridable Sub SetupTooltip(canvasPoint As PointF, e As GH_TooltipDisplayEventArgs)
-      e.Title = Owner.Name
       e.Description = Owner.Description
     End Sub
 

@@ -95,12 +95,6 @@ Namespace Grasshopper.Kernel.Data
       End Get
     End Property
 
-    Public ReadOnly Property IsEmpty As Boolean
-      Get
-        Return DataCount = 0
-      End Get
-    End Property
-
     Public ReadOnly Property Paths As IList(Of GH_Path) Implements IGH_Structure.Paths
       Get
         Return m_data.Keys
