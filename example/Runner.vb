@@ -122,11 +122,16 @@ Public NotInheritable Class Runner
     Throw New ArgumentException(key & " is ambiguous: " & String.Join(", ", hits.Select(Function(o) ClassName(o))))
   End Function
 
+  ''' <summary>The input with this NickName, else this Name; where several inputs share the
+  ''' nickname, the one whose Name is the same text wins.</summary>
+  Private Shared Function FindInput(component As IGH_Component, name As String) As IGH_Param
+    Dim input = component.Params.Input.Where(Function(p) p.NickName = name).OrderBy(Function(p) If(p.Name = name, 0, 1)).FirstOrDefault()
+    Return If(input, component.Params.Input.FirstOrDefault(Function(p) p.Name = name))
+  End Function
+
   ''' <summary>Wires the values into an input from a source parameter that holds them.</summary>
   Private Sub Wire(component As IGH_Component, name As String, values As String)
-    ' Where several inputs share the nickname, the one whose Name is the same text wins.
-    Dim input = component.Params.Input.Where(Function(p) p.NickName = name).OrderBy(Function(p) If(p.Name = name, 0, 1)).FirstOrDefault()
-    If input Is Nothing Then input = component.Params.Input.FirstOrDefault(Function(p) p.Name = name)
+    Dim input = FindInput(component, name)
     If input Is Nothing Then input = AddInput(component, name)
     Dim source As New Param_GenericObject()
     Dim branches = values.Split("|"c)
@@ -167,7 +172,7 @@ Public NotInheritable Class Runner
 
   ''' <summary>Switches an angle input to degrees, as its Degrees toggle does.</summary>
   Private Sub Degrees(component As IGH_Component, name As String)
-    Dim input = TryCast(component.Params.Input.FirstOrDefault(Function(p) p.NickName = name OrElse p.Name = name), Param_GenericObject)
+    Dim input = TryCast(FindInput(component, name), Param_GenericObject)
     If input Is Nothing OrElse Not input.AngleParameter Then Throw New ArgumentException(String.Format("{0} has no angle input {1}", component.Name, name))
     input.UseDegrees = True
   End Sub

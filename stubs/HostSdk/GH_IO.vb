@@ -78,6 +78,13 @@ Namespace GH_IO.Serialization
       Return DirectCast(Convert.ChangeType(value, GetType(T), CultureInfo.InvariantCulture), T)
     End Function
 
+    ''' <summary>Reads the item where it exists; False and the value untouched where not.</summary>
+    Private Function TryGetItem(Of T)(name As String, ByRef value As T) As Boolean
+      If Not ItemExists(name) Then Return False
+      value = GetItem(Of T)(name)
+      Return True
+    End Function
+
     Public Function GetInt32(name As String) As Integer Implements GH_IReader.GetInt32
       Return GetItem(Of Integer)(name)
     End Function
@@ -91,21 +98,15 @@ Namespace GH_IO.Serialization
     End Function
 
     Public Function TryGetString(name As String, ByRef value As String) As Boolean Implements GH_IReader.TryGetString
-      If Not ItemExists(name) Then Return False
-      value = GetString(name)
-      Return True
+      Return TryGetItem(name, value)
     End Function
 
     Public Function TryGetBoolean(name As String, ByRef value As Boolean) As Boolean Implements GH_IReader.TryGetBoolean
-      If Not ItemExists(name) Then Return False
-      value = GetBoolean(name)
-      Return True
+      Return TryGetItem(name, value)
     End Function
 
     Public Function TryGetInt32(name As String, ByRef value As Integer) As Boolean Implements GH_IReader.TryGetInt32
-      If Not ItemExists(name) Then Return False
-      value = GetInt32(name)
-      Return True
+      Return TryGetItem(name, value)
     End Function
   End Class
 End Namespace
