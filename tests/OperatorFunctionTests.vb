@@ -61,6 +61,16 @@ Public Class OperatorFunctionTests
     Assert.Equal(expected, String.Join(" ", Items(Run(args), output)))
   End Sub
 
+  ''' <summary>Text that does not evaluate stays text (a colour here, else an error); quoted text
+  ''' is evaluated again.</summary>
+  <Fact>
+  Public Sub TextInputsParsedAsExpressions()
+    Assert.Equal({"255,0,255"}, Items(Run("Component_VariableAddition", "A=255,0,0", "B=Colour:0,0,255"), "R"))
+    Assert.Equal({"8"}, Items(Run("Component_VariableAddition", "A=""3+4""", "B=1"), "R"))
+    Assert.Equal({"1", "6", "9"}, Items(Run("OperatorComponents.Component_Truncate", "I=""2*3"";1;9"), "T"))
+    Assert.Contains("Error: Truncation requires lists of pure, non-complex numbers", Run("OperatorComponents.Component_Truncate", "I=5;3+;9"))
+  End Sub
+
   <Theory>
   <InlineData("Addition", "Error: colours cannot be added to points", "A=Point:{1,2,3}", "B=Colour:1,2,3")>
   <InlineData("Division", "Error: Division by zero", "A=7", "B=0")>

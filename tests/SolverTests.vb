@@ -12,6 +12,19 @@ Public Class SolverTests
   End Sub
 
   <Fact>
+  Public Sub EachIterationOfABranchGetsItsOwnListBranch()
+    Assert.Contains("  {0;0}" & vbLf & "    0 To 0.5" & vbLf & "    0.5 To 1" & vbLf & "  {0;1}" & vbLf & "    10 To 7", Run("Div", "I=0 To 1;10 To 4", "C=2"))
+  End Sub
+
+  <Fact>
+  Public Sub ReloadKeepsTypedDataDegreesAndAttributes()
+    Assert.Equal({"11", "14"}, Items(Run("Evaluate", "x=3", "y=4;5", "--dblclick", "0,0=x*y-1", "--reload"), "r"))
+    Assert.Equal({"4.25"}, Items(Run("Operator_Division", "A=17", "--init", "4", "--reload"), "R"))
+    Assert.Equal({"0.5"}, Items(Run("FuncCos", "x=60", "--degrees", "x", "--reload"), "y"))
+    Assert.Equal({"2024-03-15 00:00:00"}, Items(Run("Calendar", "--init", "2024-02-29", "--drag", "110,42:70,42", "--reload", "--click", "163,155")))
+  End Sub
+
+  <Fact>
   Public Sub ListInputTakesAWholeBranch()
     Assert.Equal({"1 To 5"}, Items(Run("Bounds", "N=1;5|2;3"), "I"))
     Assert.Contains("  {1}" & vbLf & "    2 To 3", Run("Bounds", "N=1;5|2;3"))

@@ -24,6 +24,8 @@ Namespace Grasshopper.Kernel
     Function RespondToMouseMove(sender As GH_Canvas, e As GH_CanvasMouseEvent) As GH_ObjectResponse
     Function RespondToMouseUp(sender As GH_Canvas, e As GH_CanvasMouseEvent) As GH_ObjectResponse
     Function RespondToMouseDoubleClick(sender As GH_Canvas, e As GH_CanvasMouseEvent) As GH_ObjectResponse
+    Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
+    Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
   End Interface
 
   Public Class GH_Attributes(Of T As IGH_DocumentObject)
@@ -64,11 +66,11 @@ Namespace Grasshopper.Kernel
       Return box.IntersectsWith(Bounds)
     End Function
 
-    Public Overridable Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
+    Public Overridable Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean Implements IGH_Attributes.Write
       Return True
     End Function
 
-    Public Overridable Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
+    Public Overridable Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean Implements IGH_Attributes.Read
       Return True
     End Function
 

@@ -152,8 +152,8 @@ Namespace Grasshopper.Kernel
     Protected Overridable Sub ValuesChanged()
     End Sub
 
-    ''' <summary>Writes the named settings and the parameter layout, so that Read restores them
-    ''' and added and removed parameters.</summary>
+    ''' <summary>Writes the named settings, the parameter layout, each input's persistent data and
+    ''' the attributes, so that Read restores them and added and removed parameters.</summary>
     Public Overrides Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean
       writer.SetString("ValueNames", String.Join(";", m_values.Keys))
       For Each pair In m_values
@@ -170,10 +170,48 @@ Namespace Grasshopper.Kernel
           writer.SetString(key & "Description", list(i).Description)
           writer.SetInt32(key & "Access", list(i).Access)
           writer.SetBoolean(key & "Optional", list(i).Optional)
+          If side = "Input" Then WriteInputData(writer, key, list(i))
         Next
       Next
-      Return True
+      Return MyBase.Write(writer)
     End Function
+
+    ''' <summary>Writes an input's degrees toggle and each item of its persistent data as its goo
+    ''' type, its path and its text.</summary>
+    Private Shared Sub WriteInputData(writer As GH_IO.Serialization.GH_IWriter, key As String, param As IGH_Param)
+      If TypeOf param Is Param_GenericObject Then writer.SetBoolean(key & "Degrees", DirectCast(param, Param_GenericObject).UseDegrees)
+      Dim tree As IGH_Structure = DirectCast(param, IGH_ParamData).PersistentTree
+      Dim count As Integer = 0
+      For b As Integer = 0 To tree.PathCount - 1
+        For Each item As IGH_Goo In tree.Branch(b)
+          Dim data = key & "Data" & count & ":"
+          writer.SetString(data & "Path", tree.Paths(b).ToString())
+          writer.SetString(data & "Type", If(item Is Nothing, String.Empty, item.GetType().AssemblyQualifiedName))
+          If item IsNot Nothing Then writer.SetString(data & "Text", item.ToString())
+          count += 1
+        Next
+      Next
+      writer.SetInt32(key & "DataCount", count)
+    End Sub
+
+    ''' <summary>Restores what WriteInputData wrote: each item through its goo's CastFrom of the text.</summary>
+    Private Shared Sub ReadInputData(reader As GH_IO.Serialization.GH_IReader, key As String, param As IGH_Param)
+      If TypeOf param Is Param_GenericObject Then reader.TryGetBoolean(key & "Degrees", DirectCast(param, Param_GenericObject).UseDegrees)
+      If Not reader.ItemExists(key & "DataCount") Then Return
+      Dim tree As IGH_Structure = DirectCast(param, IGH_ParamData).PersistentTree
+      tree.Clear()
+      For k As Integer = 0 To reader.GetInt32(key & "DataCount") - 1
+        Dim data = key & "Data" & k & ":"
+        Dim path As GH_Path = Nothing
+        GH_Path.TryParse(reader.GetString(data & "Path"), path)
+        Dim goo As IGH_Goo = Nothing
+        If reader.GetString(data & "Type").Length > 0 Then
+          goo = DirectCast(Activator.CreateInstance(Type.GetType(reader.GetString(data & "Type"))), IGH_Goo)
+          goo.CastFrom(reader.GetString(data & "Text"))
+        End If
+        tree.EnsurePath(path).Add(goo)
+      Next
+    End Sub
 
     Public Overrides Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean
       If reader.ItemExists("ValueNames") Then
@@ -201,9 +239,10 @@ Namespace Grasshopper.Kernel
           list(i).Description = reader.GetString(key & "Description")
           list(i).Access = CType(reader.GetInt32(key & "Access"), GH_ParamAccess)
           list(i).Optional = reader.GetBoolean(key & "Optional")
+          If side = "Input" Then ReadInputData(reader, key, list(i))
         Next
       Next
-      Return True
+      Return MyBase.Read(reader)
     End Function
 
     Protected MustOverride Sub RegisterInputParams(pManager As GH_InputParamManager)
@@ -419,6 +458,7 @@ Namespace Grasshopper.Kernel
     Private m_iteration As Integer
     Private m_branch As Integer
     Private m_item As Integer
+    Private m_items As Integer
     Private m_path As GH_Path
     Private m_assigned As Boolean()
     Private m_gapLogic As Boolean
@@ -440,14 +480,14 @@ Namespace Grasshopper.Kernel
       Dim leader As IGH_Param = matched.FirstOrDefault(Function(p) p.VolatileData.PathCount = branches)
       For m_branch = 0 To branches - 1
         m_path = If(leader Is Nothing, New GH_Path(0), leader.VolatileData.Paths(m_branch))
-        Dim items As Integer = 1
+        m_items = 1
         For Each p As IGH_Param In matched
           If p.Access = GH_ParamAccess.item Then
             Dim b As IList = CurrentBranch(p)
-            If b IsNot Nothing Then items = Math.Max(items, b.Count)
+            If b IsNot Nothing Then m_items = Math.Max(m_items, b.Count)
           End If
         Next
-        For m_item = 0 To items - 1
+        For m_item = 0 To m_items - 1
           m_assigned = New Boolean(m_owner.Params.Output.Count - 1) {}
           m_gapLogic = True
           solve(Me)
@@ -522,8 +562,11 @@ Namespace Grasshopper.Kernel
       Return True
     End Function
 
+    ''' <summary>The input branch's path; for a list or tree output of a branch that runs several
+    ''' iterations, with the iteration's index within the branch appended.</summary>
     Public Function ParameterTargetPath(index As Integer) As GH_Path Implements IGH_DataAccess.ParameterTargetPath
-      Return m_path
+      If m_items = 1 OrElse m_owner.Params.Output(index).Access = GH_ParamAccess.item Then Return m_path
+      Return m_path.AppendElement(m_item)
     End Function
 
     Public Sub DisableGapLogic() Implements IGH_DataAccess.DisableGapLogic
@@ -537,7 +580,7 @@ Namespace Grasshopper.Kernel
 
     Private Sub Append(index As Integer, data As Object)
       m_assigned(index) = True
-      DirectCast(m_owner.Params.Output(index), IGH_ParamData).AppendVolatile(GH_GooTypes.Wrap(data), m_path)
+      DirectCast(m_owner.Params.Output(index), IGH_ParamData).AppendVolatile(GH_GooTypes.Wrap(data), ParameterTargetPath(index))
     End Sub
 
     Public Function SetData(index As Integer, data As Object) As Boolean Implements IGH_DataAccess.SetData
@@ -547,7 +590,7 @@ Namespace Grasshopper.Kernel
 
     Public Function SetDataList(index As Integer, data As IEnumerable) As Boolean Implements IGH_DataAccess.SetDataList
       m_assigned(index) = True
-      m_owner.Params.Output(index).VolatileData.EnsurePath(m_path)
+      m_owner.Params.Output(index).VolatileData.EnsurePath(ParameterTargetPath(index))
       If data Is Nothing Then Return False
       For Each item As Object In data
         Append(index, item)

@@ -716,9 +716,14 @@ Namespace Grasshopper.Kernel
       End Select
     End Function
 
-    ''' <summary>Evaluates the text with a new parser; Nothing where it does not parse.</summary>
-    Public Shared Function ParseExpression(expression As String, flag As Boolean) As Expressions.GH_Variant
-      Return New Expressions.GH_ExpressionParser(flag).Evaluate(expression)
+    ''' <summary>Evaluates the text with a new parser; text that does not evaluate comes back as a
+    ''' text variant. With recursive, a text result is evaluated again until it is no longer text
+    ''' or no longer evaluates.</summary>
+    Public Shared Function ParseExpression(expression As String, recursive As Boolean) As Expressions.GH_Variant
+      Dim result = New Expressions.GH_ExpressionParser(recursive).Evaluate(expression)
+      If result Is Nothing OrElse result.Type = Expressions.GH_VariantType.null Then Return New Expressions.GH_Variant(expression)
+      If recursive AndAlso result.Type = Expressions.GH_VariantType.text AndAlso result._String <> expression Then Return ParseExpression(result._String, True)
+      Return result
     End Function
   End Class
 End Namespace

@@ -177,13 +177,19 @@ Namespace Grasshopper.Kernel
       RaiseEvent ObjectChanged(Me, New GH_ObjectChangedEventArgs(type))
     End Sub
 
-    ''' <summary>Stores the object's settings in a chunk, as a saved file does.</summary>
+    ''' <summary>Stores the object's settings in a chunk, as a saved file does: here its
+    ''' attributes, where it has them.</summary>
     Public Overridable Function Write(writer As GH_IO.Serialization.GH_IWriter) As Boolean Implements IGH_DocumentObject.Write
-      Return True
+      If m_attributes Is Nothing Then Return True
+      writer.SetBoolean("Attributes", True)
+      Return m_attributes.Write(writer)
     End Function
 
+    ''' <summary>Restores the attributes where the chunk holds them, creating them first.</summary>
     Public Overridable Function Read(reader As GH_IO.Serialization.GH_IReader) As Boolean Implements IGH_DocumentObject.Read
-      Return True
+      If Not reader.ItemExists("Attributes") Then Return True
+      If m_attributes Is Nothing Then CreateAttributes()
+      Return m_attributes.Read(reader)
     End Function
 
     ''' <summary>Fills the object's context menu; False where it has none.</summary>
