@@ -364,8 +364,8 @@ Public NotInheritable Class Runner
     Throw New ArgumentException("No upgrade exists for " & ClassName(obj))
   End Function
 
-  ''' <summary>Prints the outputs (a parameter object: its own data), the runtime messages and
-  ''' the Message.</summary>
+  ''' <summary>Prints the outputs (a parameter object: its own data), the runtime messages of the
+  ''' inputs, the outputs and the object, and the Message.</summary>
   Private Sub Print(obj As IGH_DocumentObject)
     Dim component = TryCast(obj, GH_Component)
     Dim outputs = If(component Is Nothing, {DirectCast(obj, IGH_Param)}.ToList(), component.Params.Output)
@@ -379,7 +379,7 @@ Public NotInheritable Class Runner
         Next
       Next
     Next
-    Dim sources = If(component Is Nothing, {DirectCast(obj, IGH_ActiveObject)}, component.Params.Input.Cast(Of IGH_ActiveObject)().Concat({component}))
+    Dim sources = If(component Is Nothing, {DirectCast(obj, IGH_ActiveObject)}, component.Params.Input.Concat(component.Params.Output).Cast(Of IGH_ActiveObject)().Concat({component}))
     For Each o As IGH_ActiveObject In sources
       For Each level In {GH_RuntimeMessageLevel.Error, GH_RuntimeMessageLevel.Warning, GH_RuntimeMessageLevel.Remark}
         For Each message In o.RuntimeMessages(level)

@@ -64,6 +64,8 @@ Public Class ArrayTests
     Dim printed = Run("Replace Nulls", "--menu", "Replace Invalid Data", "--reload", "I=a;<null>;Number:NaN", "R=x;y")
     Assert.Equal({"a", "x", "y"}, Items(printed, "I"))
     Assert.Equal({"2"}, Items(printed, "N"))
+    Assert.Contains("Message: Invalids", Run("Replace Nulls", "--menu", "Replace Invalid Data", "I=a;<null>", "R=x"))
+    Assert.DoesNotContain("Message:", Run("Replace Nulls", "--read", "ReplaceInvalids=true", "--menu", "Replace Invalid Data", "I=a;<null>", "R=x"))
   End Sub
 
   <Fact>

@@ -9,6 +9,9 @@ Public Class ComplexTests
     Dim printed = Run("Complex Components", "C=3-2i")
     Assert.Equal({"3"}, Items(printed, "R"))
     Assert.Equal({"-2"}, Items(printed, "i"))
+    Dim imaginary = Run("Complex Components", "C=4i;-2.5i;i")
+    Assert.Equal({"0", "0", "0"}, Items(imaginary, "R"))
+    Assert.Equal({"4", "-2.5", "1"}, Items(imaginary, "i"))
   End Sub
 
   <Fact>

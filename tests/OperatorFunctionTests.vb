@@ -176,6 +176,18 @@ Public Class OperatorFunctionTests
   End Sub
 
   <Fact>
+  Public Sub RandomTakesADecreasingRangeAsIncreasing()
+    Assert.Equal({"3.14966140787567", "4.61376704816416", "3.98281586821322"}, Items(Run("Component_Random", "R=5 To 2", "N=3", "S=7"), "R"))
+  End Sub
+
+  <Fact>
+  Public Sub OverflowIntoTheIntegerOutputIsReported()
+    Dim printed = Run("Component_Factorial_OBSOLETE", "N=12;13")
+    Assert.Equal({"479001600", "<null>"}, Items(printed, "F"))
+    Assert.Contains("Error: Data conversion failed from Number to Integer", printed)
+  End Sub
+
+  <Fact>
   Public Sub JitterShufflesWithItsSeed()
     Dim printed = Run("Jitter", "L=1;2;3;4", "J=1", "S=3")
     Assert.Equal({"4", "1", "2", "3"}, Items(printed, "V"))

@@ -99,6 +99,7 @@ Namespace ArrayComponents
       ' ExpireSolution then recomputes with the new setting.
       RecordUndoEvent("Replace Invalid")
       m_replaceInvalids = Not m_replaceInvalids
+      UpdateMessage()
       ExpireSolution(True)
     End Sub
 

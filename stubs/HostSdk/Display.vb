@@ -1,56 +1,63 @@
 ' Stand-in for the host SDK: display colours and materials, written from this project's calls.
-' CMYK, HSL and XYZ hand on to ColorHelper; L*ab and LCH go through XYZ with the CIE formulas
-' (D65 white). Every channel is a fraction 0..1, scaled to the package's range.
+' Every channel is a fraction 0..1: CMYK and HSL by their formulas, XYZ through the sRGB matrix
+' and gamma (D65), L*ab and LCH through XYZ with the CIE formulas. A channel outside 0..255 is
+' clamped.
 Imports System.Drawing
-Imports ColorHelper
 
 Namespace Rhino.Display
   Public Structure ColorCMYK
-    Private ReadOnly m_rgb As RGB
+    Private ReadOnly m_colour As Color
 
     Public Sub New(cyan As Double, magenta As Double, yellow As Double, key As Double)
-      m_rgb = ColorHelper.ColorConverter.CmykToRgb(New CMYK(Percent(cyan), Percent(magenta), Percent(yellow), Percent(key)))
+      m_colour = Color.FromArgb(Channel((1 - cyan) * (1 - key)), Channel((1 - magenta) * (1 - key)), Channel((1 - yellow) * (1 - key)))
     End Sub
-
-    Friend Shared Function Percent(fraction As Double) As Byte
-      Return CByte(Math.Max(0, Math.Min(100, Math.Round(fraction * 100))))
-    End Function
 
     Friend Shared Function Channel(fraction As Double) As Integer
       Return CInt(Math.Max(0, Math.Min(255, Math.Round(fraction * 255))))
     End Function
 
     Public Shared Widening Operator CType(c As ColorCMYK) As Color
-      Return Color.FromArgb(c.m_rgb.R, c.m_rgb.G, c.m_rgb.B)
+      Return c.m_colour
     End Operator
   End Structure
 
   Public Structure ColorHSL
-    Private ReadOnly m_alpha As Integer
-    Private ReadOnly m_rgb As RGB
+    Private ReadOnly m_colour As Color
 
+    ''' <summary>Each channel is L - a * clamp(min(k - 3, 9 - k), -1, 1), a = S * min(L, 1 - L), k
+    ''' the hue in twelfths turned on by 0 (red), 8 (green) or 4 (blue).</summary>
     Public Sub New(alpha As Double, hue As Double, saturation As Double, luminance As Double)
-      m_alpha = ColorCMYK.Channel(alpha)
-      m_rgb = ColorHelper.ColorConverter.HslToRgb(New HSL(CInt(Math.Round(hue * 360)) Mod 360, ColorCMYK.Percent(saturation), ColorCMYK.Percent(luminance)))
+      Dim a = saturation * Math.Min(luminance, 1 - luminance)
+      Dim channel As Func(Of Integer, Integer) =
+        Function(n)
+          Dim k = (n + hue * 12) Mod 12
+          If k < 0 Then k += 12
+          Return ColorCMYK.Channel(luminance - a * Math.Max(-1, Math.Min(1, Math.Min(k - 3, 9 - k))))
+        End Function
+      m_colour = Color.FromArgb(ColorCMYK.Channel(alpha), channel(0), channel(8), channel(4))
     End Sub
 
     Public Shared Widening Operator CType(c As ColorHSL) As Color
-      Return Color.FromArgb(c.m_alpha, c.m_rgb.R, c.m_rgb.G, c.m_rgb.B)
+      Return c.m_colour
     End Operator
   End Structure
 
   ''' <summary>CIE XYZ with each stimulus 0..1 of the D65 white (Y = 1 is full luminance).</summary>
   Public Structure ColorXYZ
-    Private ReadOnly m_alpha As Integer
-    Private ReadOnly m_rgb As RGB
+    Private ReadOnly m_colour As Color
 
     Public Sub New(alpha As Double, x As Double, y As Double, z As Double)
-      m_alpha = ColorCMYK.Channel(alpha)
-      m_rgb = ColorHelper.ColorConverter.XyzToRgb(New XYZ(x * 100, y * 100, z * 100))
+      m_colour = Color.FromArgb(ColorCMYK.Channel(alpha), Gamma(3.2406 * x - 1.5372 * y - 0.4986 * z),
+                                Gamma(-0.9689 * x + 1.8758 * y + 0.0415 * z), Gamma(0.0557 * x - 0.204 * y + 1.057 * z))
     End Sub
 
+    ''' <summary>A linear sRGB value as a channel, through the sRGB gamma.</summary>
+    Private Shared Function Gamma(linear As Double) As Integer
+      Return ColorCMYK.Channel(If(linear <= 0.0031308, 12.92 * linear, 1.055 * linear ^ (1 / 2.4) - 0.055))
+    End Function
+
     Public Shared Widening Operator CType(c As ColorXYZ) As Color
-      Return Color.FromArgb(c.m_alpha, c.m_rgb.R, c.m_rgb.G, c.m_rgb.B)
+      Return c.m_colour
     End Operator
 
     ''' <summary>CIE L*a*b* (L 0..100, a and b about -128..128) to XYZ fractions, D65 white.</summary>

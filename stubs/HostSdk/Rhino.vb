@@ -90,7 +90,9 @@ Namespace Rhino.Geometry
 
     ''' <summary>Swaps the ends of a decreasing interval.</summary>
     Public Sub MakeIncreasing()
-      If m_t0 > m_t1 Then Reverse()
+      If m_t0 <= m_t1 Then Return
+      Dim t As Double = m_t0
+      m_t0 = m_t1 : m_t1 = t
     End Sub
 
     ''' <summary>[a, b] becomes [-b, -a].</summary>

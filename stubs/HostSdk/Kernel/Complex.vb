@@ -151,7 +151,7 @@ Namespace Grasshopper.Kernel.Types
     End Function
 
     Friend Shared Function TryParse(text As String, ByRef result As Complex) As Boolean
-      Dim m = System.Text.RegularExpressions.Regex.Match(text.Replace(" ", ""), "^([-+]?[0-9.]+(?:[eE][-+]?\d+)?)?(?:([-+]?[0-9.]*(?:[eE][-+]?\d+)?)i)?$")
+      Dim m = System.Text.RegularExpressions.Regex.Match(text.Replace(" ", ""), "^([-+]?[0-9.]+(?:[eE][-+]?\d+)?(?=[-+]|$))?(?:([-+]?[0-9.]*(?:[eE][-+]?\d+)?)i)?$")
       If Not m.Success OrElse text.Trim().Length = 0 Then Return False
       Dim re, im As Double
       If m.Groups(1).Success AndAlso Not Double.TryParse(m.Groups(1).Value, NumberStyles.Float, CultureInfo.InvariantCulture, re) Then Return False
