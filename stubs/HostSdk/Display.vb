@@ -25,7 +25,7 @@ Namespace Rhino.Display
     Private ReadOnly m_colour As Color
 
     ''' <summary>Each channel is L - a * clamp(min(k - 3, 9 - k), -1, 1), a = S * min(L, 1 - L), k
-    ''' the hue in twelfths turned on by 0 (red), 8 (green) or 4 (blue).</summary>
+    ''' the hue in twelfths offset by 0 (red), 8 (green) or 4 (blue).</summary>
     Public Sub New(alpha As Double, hue As Double, saturation As Double, luminance As Double)
       Dim a = saturation * Math.Min(luminance, 1 - luminance)
       Dim channel As Func(Of Integer, Integer) =

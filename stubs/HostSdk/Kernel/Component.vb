@@ -205,8 +205,9 @@ Namespace Grasshopper.Kernel
         Dim path As GH_Path = Nothing
         GH_Path.TryParse(reader.GetString(data & "Path"), path)
         Dim goo As IGH_Goo = Nothing
-        If reader.GetString(data & "Type").Length > 0 Then
-          goo = DirectCast(Activator.CreateInstance(Type.GetType(reader.GetString(data & "Type"))), IGH_Goo)
+        Dim typeName = reader.GetString(data & "Type")
+        If typeName.Length > 0 Then
+          goo = DirectCast(Activator.CreateInstance(Type.GetType(typeName)), IGH_Goo)
           goo.CastFrom(reader.GetString(data & "Text"))
         End If
         tree.EnsurePath(path).Add(goo)

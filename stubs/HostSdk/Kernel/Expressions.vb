@@ -720,7 +720,7 @@ Namespace Grasshopper.Kernel
     ''' text variant. With recursive, a text result is evaluated again until it is no longer text
     ''' or no longer evaluates.</summary>
     Public Shared Function ParseExpression(expression As String, recursive As Boolean) As Expressions.GH_Variant
-      Dim result = New Expressions.GH_ExpressionParser(recursive).Evaluate(expression)
+      Dim result = New Expressions.GH_ExpressionParser().Evaluate(expression)
       If result Is Nothing OrElse result.Type = Expressions.GH_VariantType.null Then Return New Expressions.GH_Variant(expression)
       If recursive AndAlso result.Type = Expressions.GH_VariantType.text AndAlso result._String <> expression Then Return ParseExpression(result._String, True)
       Return result
