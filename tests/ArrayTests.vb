@@ -57,6 +57,14 @@ Public Class ArrayTests
   Public Sub ListItemBatchPath()
     Dim indices = String.Join(";", Enumerable.Range(0, 60))
     Assert.Equal(Enumerable.Range(0, 60).Select(Function(i) "abc"(i Mod 3).ToString()).ToArray(), Items(Run("List Item", "L=a;b;c", "i=" & indices), "i"))
+    ' An empty data branch, or an empty branch of a wrap tree, gives nulls.
+    Dim emptyList = Run("List Item", "L={0}a;b|{1}", "i=" & indices, "W=true")
+    Assert.DoesNotContain("Error", emptyList)
+    Assert.Contains("  {1}" & vbLf & "    <null>", emptyList)
+    Dim half = String.Join(";", Enumerable.Range(0, 30))
+    Dim emptyWrap = Run("List Item", "L={0}a;b|{1}c;d", "i={0}" & half & "|{1}" & half, "W={0}true;false|{1}")
+    Assert.DoesNotContain("Error", emptyWrap)
+    Assert.Contains("  {1}" & vbLf & "    <null>", emptyWrap)
   End Sub
 
   <Fact>
@@ -98,6 +106,11 @@ Public Class ArrayTests
     Dim printed = Run("Longest List", "--menu", mode, "--reload", "A=1;2;3;4;5", "B=10;20")
     Assert.Equal(expected, String.Join(" ", Items(printed, "B")))
     Assert.Contains("Message: " & mode, printed)
+  End Sub
+
+  <Fact>
+  Public Sub LongestListInterpolatesEveryItem()
+    Assert.Equal({"10", "20", "30", "30", "40"}, Items(Run("Longest List", "--menu", "Interpolate", "A=1;2;3;4;5", "B=10;20;30;40"), "B"))
   End Sub
 
   <Theory>

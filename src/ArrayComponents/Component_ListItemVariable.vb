@@ -216,6 +216,8 @@ Namespace ArrayComponents
           If (pathIndex < 0) Then Return (False)
           If (pathIndex >= src.PathCount) Then Return (False)
           If (itemIndex < 0) Then Return (False)
+          ' An empty wrap branch has no value to reuse.
+          If (src.Branch(pathIndex).Count = 0) Then Return (False)
           If (itemIndex >= src.Branch(pathIndex).Count) Then itemIndex = src.Branch(pathIndex).Count - 1
 
           Dim obj As Object = src.Branch(pathIndex)(itemIndex)
@@ -264,7 +266,8 @@ Namespace ArrayComponents
             ' SolveInstance.
             For o As Integer = 0 To trees.Count - 1
               Dim ii As Integer = seed + (o - Me.m_baseIndex)
-              If (wrap) Then ii = GH_MathUtil.WrapInteger(ii, list.Count)
+              ' An empty list is not wrapped, as in SolveInstance, so every index gives null.
+              If (wrap AndAlso list.Count > 0) Then ii = GH_MathUtil.WrapInteger(ii, list.Count)
 
               If (ii < 0) Then
                 trees(o).Append(Nothing, path)

@@ -112,10 +112,10 @@ Namespace ArrayComponents
                 ' longest - 1 is never zero here, because a non-empty list shorter than longest
                 ' means longest is at least 2.
                 Dim fraction As Double = CDbl(ip) / CDbl(longest - 1)
-                ' Halves round to even. Example: 2 items grown to 5 gives -0.5, 0, 0.5, 1 and 1.5,
-                ' which round to 0, 0, 0, 1 and 2. The clamp below turns the 2 into 1, giving a,
-                ' a, a, b, b.
-                Dim ix As Integer = Convert.ToInt32((fraction * CDbl(list.Count)) - 0.5)
+                ' The fraction spans the first to the last item, and halves round to even.
+                ' Example: 2 items grown to 5 gives 0, 0.25, 0.5, 0.75 and 1, which round to 0, 0,
+                ' 0, 1 and 1, giving a, a, a, b, b; 4 items grown to 5 give a, b, c, c, d.
+                Dim ix As Integer = Convert.ToInt32(fraction * CDbl(list.Count - 1))
                 If (ix < 0) Then ix = 0
                 If (ix >= list.Count) Then ix = list.Count - 1
 

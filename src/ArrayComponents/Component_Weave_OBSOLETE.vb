@@ -99,6 +99,8 @@ Public Class Component_Weave_OBSOLETE
     ' The message is set only on the first iteration of a solution.
     If (DA.Iteration = 0) AndAlso Me.NullGaps Then
       Message = "Insert Nulls"
+    ElseIf (DA.Iteration = 0) Then
+      Message = Nothing
     End If
 #End Region
 

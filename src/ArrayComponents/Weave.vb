@@ -82,6 +82,8 @@ Namespace ArrayComponents
             ' Message is shared by every iteration of a solution, so it is set only once.
             If DA.Iteration = 0 AndAlso Me.NullGaps Then
                 Me.Message = "Insert Nulls"
+            ElseIf DA.Iteration = 0 Then
+                Me.Message = Nothing
             End If
 
             'Weave pattern
