@@ -37,6 +37,10 @@ Public Class ColourTests
     Assert.Equal({"0.501960784313725"}, Items(printed, "A"))
     Assert.Equal({"0.333333333333333"}, Items(printed, "H"))
     Assert.Equal({"1"}, Items(printed, "S"))
+    Assert.Equal({"1"}, Items(printed, "V"))
+    Dim pastel = Run("Split AHSV", "C=255,200,200")
+    Assert.Equal({"0.215686274509804"}, Items(pastel, "S"))
+    Assert.Equal({"1"}, Items(pastel, "V"))
   End Sub
 
   <Fact>

@@ -31,11 +31,13 @@ Namespace ColourComponents
             ' GetHue returns degrees 0..360, so this maps hue to 0.0..1.0, e.g. 180 degrees gives
             ' 0.5.
             DA.SetData(1, CDbl(C.Value.GetHue()) / 360.0)
-            ' GetSaturation already returns 0.0..1.0 and needs no scaling.
-            DA.SetData(2, C.Value.GetSaturation())
-            ' GetBrightness is (max + min) / 2 of the RGB channels on a 0..1 scale, so pure red
-            ' gives 0.5.
-            DA.SetData(3, C.Value.GetBrightness())
+            ' HSV saturation is (max - min) / max of the RGB channels, 0 for black, so the pastel
+            ' 255,200,200 gives about 0.216.
+            Dim max As Integer = Math.Max(C.Value.R, Math.Max(C.Value.G, C.Value.B))
+            Dim min As Integer = Math.Min(C.Value.R, Math.Min(C.Value.G, C.Value.B))
+            DA.SetData(2, If(max = 0, 0.0, (max - min) / CDbl(max)))
+            ' HSV value is the largest RGB channel on a 0..1 scale, so pure red gives 1.0.
+            DA.SetData(3, max / 255.0)
         End Sub
 
         Public Overrides ReadOnly Property Exposure() As GH_Exposure
