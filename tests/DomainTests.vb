@@ -76,6 +76,7 @@ Public Class DomainTests
   <Fact>
   Public Sub Bounds2D()
     Assert.Equal({"1 To 4 x -1 To 2"}, Items(Run("Bounds 2D", "C={1,2,3};{4,-1,0}"), "I"))
+    Assert.Equal({"<null>"}, Items(Run("Bounds 2D", "C=<null>"), "I"))
   End Sub
 
   <Fact>

@@ -52,6 +52,8 @@ Namespace DomainComponents
         miny = Math.Min(miny, n.Value.Y)
         maxy = Math.Max(maxy, n.Value.Y)
       Next
+      ' Only null or invalid points leave the bounds untouched, and give no output.
+      If minx > maxx Then Return
 
       ' Pack values
       DA.SetData(0, New UVInterval(New Interval(minx, maxx), _
