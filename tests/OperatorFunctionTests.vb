@@ -73,7 +73,9 @@ Public Class OperatorFunctionTests
 
   <Theory>
   <InlineData("Addition", "Error: colours cannot be added to points", "A=Point:{1,2,3}", "B=Colour:1,2,3")>
+  <InlineData("Addition", "Error: colours cannot be added to points", "A=Vector:{1,0,0}", "B=Point:{1,2,3}", "C=Colour:1,2,3")>
   <InlineData("Division", "Error: Division by zero", "A=7", "B=0")>
+  <InlineData("Division", "Error: Division by zero", "A=Complex:1+1i", "B=Complex:0+0i")>
   <InlineData("Integer Division", "Error: Division by zero", "A=7", "B=0")>
   <InlineData("Mass Addition", "Error: Mass addition requires lists of pure numbers or vectors", "I=1;Vector:{1,0,0}")>
   <InlineData("Average", "Error: Averaging requires lists of identical data types", "I=1;Point:{0,0,0}")>
@@ -122,14 +124,20 @@ Public Class OperatorFunctionTests
   <InlineData("Cosine", "180", "-1")>
   <InlineData("Tangent", "45", "1")>
   <InlineData("Sinc", "0", "1")>
-  <InlineData("ArcSine", "1", "0.0174541787375852")>
-  <InlineData("ArcCosine", "0.5", "1.56206956976911")>
-  <InlineData("ArcTangent", "1", "0.0174515206514658")>
   <InlineData("Secant", "60", "2")>
   <InlineData("CoSecant", "30", "2")>
   <InlineData("CoTangent", "45", "1")>
   Public Sub TrigInDegrees(name As String, x As String, expected As String)
     Assert.Equal({expected}, Items(Run(name, "--degrees", "x", "x=" & x), "y"))
+  End Sub
+
+  ''' <summary>The inverse functions take a ratio, which has no degrees.</summary>
+  <Theory>
+  <InlineData("ArcSine")>
+  <InlineData("ArcCosine")>
+  <InlineData("ArcTangent")>
+  Public Sub InverseTrigTakesNoDegrees(name As String)
+    Assert.StartsWith(name & " has no angle input x", Run(name, "--degrees", "x", "x=1"))
   End Sub
 
   <Theory>
@@ -156,7 +164,8 @@ Public Class OperatorFunctionTests
   <InlineData("y", "3.23606797749979", "Golden Ratio", "N=2")>
   <InlineData("F", "120", "Factorial", "N=5")>
   <InlineData("F", "2.43290200817664E+18", "Factorial", "N=20")>
-  <InlineData("S", "1 1 2 3 5 8 13 21", "Fibonacci", "A=1", "B=1", "N=6")>
+  <InlineData("S", "1 1 2 3 5 8", "Fibonacci", "A=1", "B=1", "N=6")>
+  <InlineData("S", "1", "Fibonacci", "A=1", "B=1", "N=1")>
   <InlineData("S", "1 3 5 7", "Series", "S=1", "N=2", "C=4")>
   <InlineData("R", "0 0.25 0.5 0.75 1", "Range", "D=Domain:0 To 1", "N=4")>
   <InlineData("S", "xA xB xAA xAB xBA", "Sequence", "C=5", "P=AB", "F=x{0}")>

@@ -63,6 +63,7 @@ Namespace FunctionComponents
                     ' A double keeps factorials finite up to 170!, though large results are
                     ' rounded rather than exact.
                     Dim _F64 As Double = DoubleFactorial(tN)
+                    If Double.IsInfinity(_F64) Then Throw New OverflowException()
                     DA.SetData(0, New GH_Number(_F64))
                 Catch ex2 As Exception
                     AddRuntimeMessage(GH_RuntimeMessageLevel.Error, String.Format("Factorial too big to be computed ({0}!)", tN))

@@ -72,12 +72,12 @@ Public Class Component_Fibonacci
 
     ' Create our new set and add the seed numbers.
     Dim fib_set As New List(Of GH_Number)
-    ' Both seeds are always output before any computed value.
+    ' The seeds are output before any computed value: seed A alone for one value, both for more.
     fib_set.Add(New GH_Number(cur))
-    fib_set.Add(New GH_Number(val))
+    If num > 1 Then fib_set.Add(New GH_Number(val))
 
-    ' Create the following numbers.
-    For i As Integer = 1 To num
+    ' Create the following numbers, so that the set holds num values.
+    For i As Integer = 3 To num
       ' val becomes the sum of the last two values, and cur = val - cur then recovers the previous
       ' val without a temporary. With cur = 1 and val = 2, val becomes 3 and cur becomes 3 - 1 =
       ' 2. With doubles of very different size the subtraction can lose precision, and sums beyond

@@ -41,7 +41,9 @@ Namespace FunctionComponents
 #Region "Evaluation"
 
     Protected Overrides Function Func_Int(x As Integer) As Object
-      ' Integer arithmetic, so the output stays an Integer: 3 gives 27.
+      ' Integer arithmetic, so the output stays an Integer: 3 gives 27. A cube past the Integer
+      ' range is a Double.
+      If Math.Abs(CLng(x)) > 1290 Then Return CDbl(x) * x * x
       Return x * x * x
     End Function
 

@@ -41,7 +41,9 @@ Namespace FunctionComponents
 #Region "Evaluation"
 
     Protected Overrides Function Func_Int(x As Integer) As Object
-      ' Integer arithmetic, so the output stays an Integer: 5 gives 25.
+      ' Integer arithmetic, so the output stays an Integer: 5 gives 25. A square past the Integer
+      ' range is a Double.
+      If Math.Abs(CLng(x)) > 46340 Then Return CDbl(x) * x
       Return x * x
     End Function
 

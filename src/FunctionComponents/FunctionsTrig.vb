@@ -333,7 +333,8 @@ Public Class FuncASin
 
     Protected Overrides Sub RegisterInputParams(pManager As GH_InputParamManager)
         MyBase.RegisterInputParams(pManager)
-        DirectCast(pManager.Param(0), Parameters.Param_GenericObject).AngleParameter = True
+        ' The input is a ratio, not an angle, so it has no degrees toggle.
+        DirectCast(pManager.Param(0), Parameters.Param_GenericObject).AngleParameter = False
     End Sub
 
     Public Overrides ReadOnly Property Exposure As Grasshopper.Kernel.GH_Exposure
@@ -424,7 +425,8 @@ Public Class FuncACos
 
     Protected Overrides Sub RegisterInputParams(pManager As GH_InputParamManager)
         MyBase.RegisterInputParams(pManager)
-        DirectCast(pManager.Param(0), Parameters.Param_GenericObject).AngleParameter = True
+        ' The input is a ratio, not an angle, so it has no degrees toggle.
+        DirectCast(pManager.Param(0), Parameters.Param_GenericObject).AngleParameter = False
     End Sub
 
     Public Overrides ReadOnly Property Exposure As Grasshopper.Kernel.GH_Exposure
@@ -508,7 +510,8 @@ Public Class FuncATan
 
     Protected Overrides Sub RegisterInputParams(pManager As GH_InputParamManager)
         MyBase.RegisterInputParams(pManager)
-        DirectCast(pManager.Param(0), Parameters.Param_GenericObject).AngleParameter = True
+        ' The input is a ratio, not an angle, so it has no degrees toggle.
+        DirectCast(pManager.Param(0), Parameters.Param_GenericObject).AngleParameter = False
     End Sub
 
     Public Overrides ReadOnly Property Exposure As Grasshopper.Kernel.GH_Exposure
