@@ -36,7 +36,7 @@ Public Class Component_Entwine
     ''' Registers all the output parameters for this component.
     ''' </summary>
     Protected Overrides Sub RegisterOutputParams(ByVal pManager As GH_Component.GH_OutputParamManager)
-        pManager.AddGenericParameter("Result", "R", "Entwined result", GH_ParamAccess.item)
+        pManager.AddGenericParameter("Result", "R", "Entwined result", GH_ParamAccess.tree)
     End Sub
 
 
