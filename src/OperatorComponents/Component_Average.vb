@@ -49,6 +49,8 @@ Namespace OperatorComponents
       ' Input data
       Dim inputData As New List(Of GH_Number)
       If (Not DA.GetDataList(0, inputData)) Then Return
+      ' Empty items are skipped, and count for none of the means.
+      inputData.RemoveAll(Function(n) n Is Nothing)
       If (inputData.Count = 0) Then Return
 
       ' Solve arithmetic mean

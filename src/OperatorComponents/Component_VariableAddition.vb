@@ -424,9 +424,10 @@ Namespace OperatorComponents
                 Return True
 
               Case GH_QuickCastType.vec
-                ' A point joining a vector total is taken as its offset from the origin, so the
-                ' result stays a vector.
-                m_vector += (data.QC_Pt() - Rhino.Geometry.Point3d.Origin)
+                ' A point joining a vector total is moved by it, so the result is a point, as
+                ' when the vector joins a point total.
+                m_type = GH_QuickCastType.pt
+                m_point = data.QC_Pt() + m_vector
                 Return True
 
               Case GH_QuickCastType.col

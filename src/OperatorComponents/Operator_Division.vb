@@ -85,6 +85,11 @@ Namespace OperatorComponents
     End Function
 
     Protected Overrides Function CpxCpx(A As Kernel.Types.Complex, B As Kernel.Types.Complex) As Object
+      If B.Real = 0 AndAlso B.Imaginary = 0 Then
+        AddRuntimeMessage(GH_RuntimeMessageLevel.Error, "Division by zero")
+        Return Nothing
+      End If
+
       Return A / B
     End Function
 
