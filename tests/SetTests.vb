@@ -26,7 +26,7 @@ Public Class SetTests
 
   <Fact>
   Public Sub CarthesianProduct()
-    Assert.Contains("  {0;0}" & vbLf & "    1" & vbLf & "    a" & vbLf & "  {0;1}" & vbLf & "    2" & vbLf & "    b", Run("Carthesian Product", "A=1;2", "B=a;b"))
+    Assert.Contains("  {0;0;0}" & vbLf & "    1" & vbLf & "    a" & vbLf & "  {0;0;1}" & vbLf & "    1" & vbLf & "    b" & vbLf & "  {0;1;0}" & vbLf & "    2" & vbLf & "    a" & vbLf & "  {0;1;1}" & vbLf & "    2" & vbLf & "    b", Run("Carthesian Product", "A=1;2", "B=a;b"))
     Assert.Contains("Error: A and B must have the same cardinality", Run("Carthesian Product", "A=1;2", "B=a"))
   End Sub
 

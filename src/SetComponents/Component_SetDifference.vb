@@ -340,11 +340,14 @@ Namespace SetComponents
             Dim pP As Data.GH_Path = DA.ParameterTargetPath(0)
 
             For i As Integer = 0 To nA.Count - 1
-                ' Item i goes to a sub-branch ending in i. For example, with target path {0},
-                ' A={a,b} and B={x,y} give {0;0}=(a,x) and {0;1}=(b,y).
-                Dim gP As Data.GH_Path = pP.AppendElement(i)
-                Dim oL As New List(Of IGH_Goo)(2) From {nA(i), nB(i)}
-                oP.AppendRange(oL, gP)
+                For j As Integer = 0 To nB.Count - 1
+                    ' Pair (i, j) goes to a sub-branch ending in i;j. For example, with target path
+                    ' {0}, A={a,b} and B={x,y} give {0;0;0}=(a,x), {0;0;1}=(a,y), {0;1;0}=(b,x) and
+                    ' {0;1;1}=(b,y).
+                    Dim gP As Data.GH_Path = pP.AppendElement(i).AppendElement(j)
+                    Dim oL As New List(Of IGH_Goo)(2) From {nA(i), nB(j)}
+                    oP.AppendRange(oL, gP)
+                Next
             Next
 
             DA.SetDataTree(0, oP)
