@@ -61,6 +61,8 @@ Public Class TextTests
     Dim printed = Run("Replace Text", "--menu", "Recursive", "--reload", "T=aaaa", "F=aa", "R=a")
     Assert.Equal({"a"}, Items(printed, "R"))
     Assert.Contains("Message: Recursive", printed)
+    ' A replacement that holds the fragment is replaced once, not without end.
+    Assert.Equal({"aab"}, Items(Run("Replace Text", "--menu", "Recursive", "T=ab", "F=a", "R=aa"), "R"))
   End Sub
 
   <Fact>
@@ -87,6 +89,9 @@ Public Class TextTests
   Public Sub FormatWithACultureAndMoreData()
     Assert.Equal({"3,14 and x"}, Items(Run("Format", "F=Text:{0:0.00} and {1}", "C=de-DE", "0=3.14159", "1=x"), "T"))
     Assert.Equal({"abc"}, Items(Run("Format", "F=Text:{0}{1}{2}", "0=a", "1=b", "2=c"), "T"))
+    ' An empty input keeps its placeholder, in the hidden Format too.
+    Assert.Equal({"-x"}, Items(Run("Component_FormatText", "F={0}-{1}", "1=x"), "T"))
+    Assert.Equal({"-x"}, Items(Run("Component_FormatString_OBSOLETE", "F={0}-{1}", "1=x"), "T"))
   End Sub
 
   <Fact>

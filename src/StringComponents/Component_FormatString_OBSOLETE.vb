@@ -61,11 +61,11 @@ Namespace StringComponents
 
       'Gather per-parameter data into a single array.
       Dim data As New List(Of Object)
-      ' Input i supplies placeholder {i-1}. An input with no data adds nothing, so every value
-      ' after it moves down one placeholder.
+      ' Input i supplies placeholder {i-1}. An input with no data adds a null, so every value
+      ' after it keeps its placeholder.
       For i As Integer = 1 To Params.Input.Count - 1
         Dim goo As IGH_Goo = Nothing
-        If Not DA.GetData(Of IGH_Goo)(i, goo) Then Continue For
+        If Not DA.GetData(Of IGH_Goo)(i, goo) Then data.Add(Nothing) : Continue For
 
         If goo Is Nothing Then
           data.Add(Nothing)

@@ -57,8 +57,8 @@ Public Class Component_FormatText
         If Not DA.GetData(1, culture) Then Return
 
         Dim temp As New List(Of Object)
-        ' An input that yields no data is not added, so each later value moves down one slot in
-        ' the argument array.
+        ' An input that yields no data adds a null, so each later value keeps its slot in the
+        ' argument array.
         For i As Integer = 2 To Params.Input.Count - 1
 
             Dim goo As IGH_Goo = Nothing
@@ -75,6 +75,8 @@ Public Class Component_FormatText
                         temp.Add(x)
                     End If
                 End If
+            Else
+                temp.Add(Nothing)
             End If
 
         Next

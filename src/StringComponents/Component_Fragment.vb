@@ -64,12 +64,12 @@ Namespace StringComponents
         Return
       End If
 
-      ' "Grasshopper" from index 5 with no count gives "hopper". With count 3 it gives "hop", and
-      ' count 0 gives empty text.
+      ' "Grasshopper" from index 5 with no count gives "hopper". With count 3 it gives "hop",
+      ' count 0 gives empty text, and a count past the end stops at the end.
       If count < 0 Then
         DA.SetData(0, text.Substring(index))
       Else
-        DA.SetData(0, text.Substring(index, count))
+        DA.SetData(0, text.Substring(index, Math.Min(count, text.Length - index)))
       End If
 
     End Sub

@@ -93,8 +93,9 @@ Public Class Component_ReplaceText
                 l = m
             End If
             ' This check comes after the length test, so the non-recursive mode still performs
-            ' exactly one pass.
-            If Not RecursiveReplace Then Exit While
+            ' exactly one pass. A replacement that holds the fragment brings it back on every pass,
+            ' so it is replaced once too.
+            If Not RecursiveReplace OrElse replace.Contains(find) Then Exit While
         End While
 
         DA.SetData(0, text)
