@@ -64,6 +64,7 @@ Public Class TimeTests
     Assert.Equal({"2024-02-15 00:00:00"}, Items(Run("Calendar", "--init", "2024-02-10", "--click", "135,155", "--reload")))
     Dim file = Path.Combine(Path.GetTempPath(), "calendar-render.png")
     Assert.Contains("Rendered " & file & ": bounds 0,0 214x262", Run("Calendar", "--init", "2024-02-10", "--render", file))
+    Assert.Contains("Rendered " & file, Run("Calendar", "--init", "0001-01-15", "--render", file))
   End Sub
 
   <Fact>

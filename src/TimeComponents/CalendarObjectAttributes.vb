@@ -223,7 +223,10 @@ Namespace TimeComponents
           Dim x = gridBounds.X + (i * w)
           Dim y = gridBounds.Y + (j * h)
 
-          Dim date_ = New Date(firstDay + currentDay * TimeSpan.TicksPerDay)
+          ' A cell before 1 January of year 1 has no date. It takes the last date there is, of
+          ' another month, so it is hatched like the other days outside the month.
+          Dim ticks As Long = firstDay + currentDay * TimeSpan.TicksPerDay
+          Dim date_ = New Date(If(ticks < 0, Date.MaxValue.Ticks, ticks))
           date_ = GH_Convert.CreatePureDate(date_)
 
           Dim box = New DateBox()

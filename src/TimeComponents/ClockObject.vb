@@ -26,9 +26,10 @@ Namespace TimeComponents
     Public Sub SetInitCode(code As String) Implements IGH_InitCodeAware.SetInitCode
       Try
         Dim ti As DateTime
-        ' A code that does not parse leaves the time set by the constructor.
+        ' A code that does not parse leaves the time set by the constructor. Only the time of day
+        ' is kept, as LocalSpan needs.
         If GH_Convert.StringToTime(code, ti) Then
-          m_time = ti
+          m_time = GH_Convert.CreatePureTime(ti)
         End If
       Catch Ex As Exception
       End Try

@@ -151,6 +151,9 @@ Namespace TimeComponents
         ' Escape restores the time held at the start of the drag.
         Owner.LocalTime = New DateTime(m_tuningData.InitialValue)
         Owner.ExpireSolution(True)
+        ' The drag ends here, as on mouse up.
+        m_tuningData = Nothing
+        m_currentHand = ClockHand.None
         Return GH_ObjectResponse.Release
       End If
       Return MyBase.RespondToKeyDown(sender, e)

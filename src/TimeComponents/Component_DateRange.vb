@@ -102,6 +102,10 @@ Public Class Component_DateRange
             For i As Integer = 0 To result.Count - 1
                 result(i) = GH_Convert.CreatePureTime(result(i))
             Next
+        ElseIf timeKind = GH_TimeKind.pure_date Then
+            For i As Integer = 0 To result.Count - 1
+                result(i) = GH_Convert.CreatePureDate(result(i))
+            Next
         End If
 
         DA.SetDataList(0, result)

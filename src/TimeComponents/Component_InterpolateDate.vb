@@ -77,9 +77,11 @@ Public Class Component_InterpolateDate
         Dim resultTicks As Long = CLng(aTicks + t * (bTicks - aTicks))
         Dim result As New Date(resultTicks)
 
-        ' Only pure times are converted back. Other results keep the shifted ticks.
+        ' Pure times and pure dates are converted back. Ordinary results were never shifted.
         If timeKind = GH_TimeKind.pure_time Then
             DA.SetData(0, GH_Convert.CreatePureTime(result))
+        ElseIf timeKind = GH_TimeKind.pure_date Then
+            DA.SetData(0, GH_Convert.CreatePureDate(result))
         Else
             DA.SetData(0, result)
         End If
