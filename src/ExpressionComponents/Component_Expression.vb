@@ -189,6 +189,7 @@ Namespace ExpressionComponents
                 Expression = editor.Expression
                 If Expression Is Nothing Then Expression = String.Empty
             End If
+            editor.Dispose()
 
             ' Runs even on cancel, because previews solved with a temporary expression and the
             ' output must reflect the restored one.

@@ -38,14 +38,15 @@ Namespace ExpressionComponents
     ''' Opens the expression editor on the stored text. Text accepted with OK replaces it.
     ''' </summary>
     Public Sub DisplayExpressionEditor()
-      Dim editor As New GH_ExpressionEditor()
-      Dim current As GH_String = PersistentData.FirstItem(True)
-      If current IsNot Nothing Then editor.Expression = current.Value
-      GH_WindowsFormUtil.CenterFormOnCursor(editor, True)
-      If editor.ShowDialog(Instances.DocumentEditor) <> DialogResult.OK Then Return
+      Using editor As New GH_ExpressionEditor()
+        Dim current As GH_String = PersistentData.FirstItem(True)
+        If current IsNot Nothing Then editor.Expression = current.Value
+        GH_WindowsFormUtil.CenterFormOnCursor(editor, True)
+        If editor.ShowDialog(Instances.DocumentEditor) <> DialogResult.OK Then Return
 
-      RecordUndoEvent("Change Expression")
-      SetPersistentData(editor.Expression)
+        RecordUndoEvent("Change Expression")
+        SetPersistentData(editor.Expression)
+      End Using
       ExpireSolution(True)
     End Sub
   End Class

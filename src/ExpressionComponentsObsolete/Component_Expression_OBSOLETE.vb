@@ -164,6 +164,7 @@ Namespace ExpressionComponentsObsolete
       If (rc = System.Windows.Forms.DialogResult.OK) Then
         Me.Expression = gh_ee.Expression
       End If
+      gh_ee.Dispose()
 
       ' This runs even when the dialog is cancelled, so outputs left over from a preview are
       ' recomputed with the stored expression.
