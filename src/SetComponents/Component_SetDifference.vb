@@ -46,30 +46,30 @@ Namespace SetComponents
 
         Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
 
-            Dim nA As New List(Of IGH_QuickCast)
-            Dim nB As New List(Of IGH_QuickCast)
+            Dim setA As New List(Of IGH_QuickCast)
+            Dim setB As New List(Of IGH_QuickCast)
             ' If either input yields no data, the solve ends and no output is set. An empty A or B
             ' still reaches the loops.
-            If Not DA.GetDataList(Of IGH_QuickCast)(0, nA) Then Return
-            If Not DA.GetDataList(Of IGH_QuickCast)(1, nB) Then Return
-            Dim nX As New IGH_QuickCastTable
-            Dim [oR] As New List(Of IGH_QuickCast)(Math.Min(nA.Count, nB.Count))
+            If Not DA.GetDataList(Of IGH_QuickCast)(0, setA) Then Return
+            If Not DA.GetDataList(Of IGH_QuickCast)(1, setB) Then Return
+            Dim lookup As New IGH_QuickCastTable
+            Dim result As New List(Of IGH_QuickCast)(Math.Min(setA.Count, setB.Count))
 
             ' B only needs to be looked up, so it is reduced to its distinct values first.
-            For i As Integer = 0 To nB.Count - 1
-                If nB(i) Is Nothing Then Continue For
-                If nX.IsDefined(nB(i)) Then Continue For
-                nX.AddItem(nB(i))
+            For i As Integer = 0 To setB.Count - 1
+                If setB(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setB(i)) Then Continue For
+                lookup.AddItem(setB(i))
             Next
             ' A is not deduplicated, so repeated values in A that are absent from B stay repeated.
             ' For example, A={1,1,2} and B={2} give {1,1}.
-            For i As Integer = 0 To nA.Count - 1
-                If nA(i) Is Nothing Then Continue For
-                If nX.IsDefined(nA(i)) Then Continue For
-                [oR].Add(nA(i))
+            For i As Integer = 0 To setA.Count - 1
+                If setA(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setA(i)) Then Continue For
+                result.Add(setA(i))
             Next
 
-            DA.SetDataList(0, [oR])
+            DA.SetDataList(0, result)
 
         End Sub
 
@@ -115,40 +115,40 @@ Namespace SetComponents
 
         Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
 
-            Dim nA As New List(Of IGH_QuickCast), nB As New List(Of IGH_QuickCast)
-            If Not DA.GetDataList(Of IGH_QuickCast)(0, nA) Then Return
-            If Not DA.GetDataList(Of IGH_QuickCast)(1, nB) Then Return
-            Dim nX As New IGH_QuickCastTable
-            Dim [oR] As New List(Of IGH_QuickCast)(Math.Min(nA.Count, nB.Count))
+            Dim setA As New List(Of IGH_QuickCast), setB As New List(Of IGH_QuickCast)
+            If Not DA.GetDataList(Of IGH_QuickCast)(0, setA) Then Return
+            If Not DA.GetDataList(Of IGH_QuickCast)(1, setB) Then Return
+            Dim lookup As New IGH_QuickCastTable
+            Dim result As New List(Of IGH_QuickCast)(Math.Min(setA.Count, setB.Count))
 
             ' The first pass tests A against the distinct values of B.
-            For i As Integer = 0 To nB.Count - 1
-                If nB(i) Is Nothing Then Continue For
-                If nX.IsDefined(nB(i)) Then Continue For
-                nX.AddItem(nB(i))
+            For i As Integer = 0 To setB.Count - 1
+                If setB(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setB(i)) Then Continue For
+                lookup.AddItem(setB(i))
             Next
-            For i As Integer = 0 To nA.Count - 1
-                If nA(i) Is Nothing Then Continue For
-                If nX.IsDefined(nA(i)) Then Continue For
-                [oR].Add(nA(i))
+            For i As Integer = 0 To setA.Count - 1
+                If setA(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setA(i)) Then Continue For
+                result.Add(setA(i))
             Next
             ' A new table is required here. Reusing the B table would test B against itself and
             ' drop every B item.
-            nX = New IGH_QuickCastTable
-            For i As Integer = 0 To nA.Count - 1
-                If nA(i) Is Nothing Then Continue For
-                If nX.IsDefined(nA(i)) Then Continue For
-                nX.AddItem(nA(i))
+            lookup = New IGH_QuickCastTable
+            For i As Integer = 0 To setA.Count - 1
+                If setA(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setA(i)) Then Continue For
+                lookup.AddItem(setA(i))
             Next
             ' The second pass appends the items of B that are not in A, after all items that occur
             ' only in A.
-            For i As Integer = 0 To nB.Count - 1
-                If nB(i) Is Nothing Then Continue For
-                If nX.IsDefined(nB(i)) Then Continue For
-                [oR].Add(nB(i))
+            For i As Integer = 0 To setB.Count - 1
+                If setB(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setB(i)) Then Continue For
+                result.Add(setB(i))
             Next
 
-            DA.SetDataList(0, [oR])
+            DA.SetDataList(0, result)
 
         End Sub
 
@@ -194,24 +194,24 @@ Namespace SetComponents
 
         Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
 
-            Dim nA As New List(Of IGH_QuickCast), nB As New List(Of IGH_QuickCast)
-            If Not DA.GetDataList(Of IGH_QuickCast)(0, nA) Then Return
-            If Not DA.GetDataList(Of IGH_QuickCast)(1, nB) Then Return
-            Dim nX As New IGH_QuickCastTable
+            Dim setA As New List(Of IGH_QuickCast), setB As New List(Of IGH_QuickCast)
+            If Not DA.GetDataList(Of IGH_QuickCast)(0, setA) Then Return
+            If Not DA.GetDataList(Of IGH_QuickCast)(1, setB) Then Return
+            Dim lookup As New IGH_QuickCastTable
 
             ' A is reduced to its distinct values, so repeat counts do not matter. For example,
             ' A={1} and B={1,1} give True.
-            For i As Integer = 0 To nA.Count - 1
-                If nA(i) Is Nothing Then Continue For
-                If nX.IsDefined(nA(i)) Then Continue For
-                nX.AddItem(nA(i))
+            For i As Integer = 0 To setA.Count - 1
+                If setA(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setA(i)) Then Continue For
+                lookup.AddItem(setA(i))
             Next
 
-            For i As Integer = 0 To nB.Count - 1
-                If nB(i) Is Nothing Then Continue For
+            For i As Integer = 0 To setB.Count - 1
+                If setB(i) Is Nothing Then Continue For
                 ' The test stops at the first item of B that is missing from A. If B has no
                 ' non-null items, the loop finds nothing and the result is True.
-                If Not nX.IsDefined(nB(i)) Then DA.SetData(0, False) : Return
+                If Not lookup.IsDefined(setB(i)) Then DA.SetData(0, False) : Return
             Next
 
             DA.SetData(0, True)
@@ -260,22 +260,22 @@ Namespace SetComponents
 
         Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
 
-            Dim nA As New List(Of IGH_QuickCast), nB As New List(Of IGH_QuickCast)
-            If Not DA.GetDataList(Of IGH_QuickCast)(0, nA) Then Return
-            If Not DA.GetDataList(Of IGH_QuickCast)(1, nB) Then Return
-            Dim nX As New IGH_QuickCastTable
+            Dim setA As New List(Of IGH_QuickCast), setB As New List(Of IGH_QuickCast)
+            If Not DA.GetDataList(Of IGH_QuickCast)(0, setA) Then Return
+            If Not DA.GetDataList(Of IGH_QuickCast)(1, setB) Then Return
+            Dim lookup As New IGH_QuickCastTable
 
-            For i As Integer = 0 To nA.Count - 1
-                If nA(i) Is Nothing Then Continue For
-                If nX.IsDefined(nA(i)) Then Continue For
-                nX.AddItem(nA(i))
+            For i As Integer = 0 To setA.Count - 1
+                If setA(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setA(i)) Then Continue For
+                lookup.AddItem(setA(i))
             Next
 
-            For i As Integer = 0 To nB.Count - 1
-                If nB(i) Is Nothing Then Continue For
+            For i As Integer = 0 To setB.Count - 1
+                If setB(i) Is Nothing Then Continue For
                 ' The test stops at the first shared value. If either list has no non-null items,
                 ' the result is True.
-                If nX.IsDefined(nB(i)) Then DA.SetData(0, False) : Return
+                If lookup.IsDefined(setB(i)) Then DA.SetData(0, False) : Return
             Next
 
             DA.SetData(0, True)
@@ -323,34 +323,34 @@ Namespace SetComponents
 
         Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
 
-            Dim nA As New List(Of IGH_Goo), nB As New List(Of IGH_Goo)
-            If Not DA.GetDataList(Of IGH_Goo)(0, nA) Then Return
-            If Not DA.GetDataList(Of IGH_Goo)(1, nB) Then Return
+            Dim setA As New List(Of IGH_Goo), setB As New List(Of IGH_Goo)
+            If Not DA.GetDataList(Of IGH_Goo)(0, setA) Then Return
+            If Not DA.GetDataList(Of IGH_Goo)(1, setB) Then Return
 
             ' Lists of different lengths give an error and no output. Two empty lists pass this
             ' check and produce an empty tree.
-            If nA.Count <> nB.Count Then
+            If setA.Count <> setB.Count Then
                 AddRuntimeMessage(GH_RuntimeMessageLevel.Error, "A and B must have the same cardinality")
                 Return
             End If
 
-            Dim oP As New Data.GH_Structure(Of IGH_Goo)
+            Dim product As New Data.GH_Structure(Of IGH_Goo)
             ' Branches are built under the path Grasshopper assigns to this output for the current
             ' iteration, so the solutions from separate input branches do not collide.
-            Dim pP As Data.GH_Path = DA.ParameterTargetPath(0)
+            Dim targetPath As Data.GH_Path = DA.ParameterTargetPath(0)
 
-            For i As Integer = 0 To nA.Count - 1
-                For j As Integer = 0 To nB.Count - 1
+            For i As Integer = 0 To setA.Count - 1
+                For j As Integer = 0 To setB.Count - 1
                     ' Pair (i, j) goes to a sub-branch ending in i;j. For example, with target path
                     ' {0}, A={a,b} and B={x,y} give {0;0;0}=(a,x), {0;0;1}=(a,y), {0;1;0}=(b,x) and
                     ' {0;1;1}=(b,y).
-                    Dim gP As Data.GH_Path = pP.AppendElement(i).AppendElement(j)
-                    Dim oL As New List(Of IGH_Goo)(2) From {nA(i), nB(j)}
-                    oP.AppendRange(oL, gP)
+                    Dim path As Data.GH_Path = targetPath.AppendElement(i).AppendElement(j)
+                    Dim pair As New List(Of IGH_Goo)(2) From {setA(i), setB(j)}
+                    product.AppendRange(pair, path)
                 Next
             Next
 
-            DA.SetDataTree(0, oP)
+            DA.SetDataTree(0, product)
 
         End Sub
 
