@@ -46,28 +46,28 @@ Namespace SetComponents
 
         Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
 
-            Dim nA As New List(Of IGH_QuickCast), nB As New List(Of IGH_QuickCast)
+            Dim setA As New List(Of IGH_QuickCast), setB As New List(Of IGH_QuickCast)
             ' If either input yields no data, the solve ends and no output is set.
-            If Not DA.GetDataList(Of IGH_QuickCast)(0, nA) Then Return
-            If Not DA.GetDataList(Of IGH_QuickCast)(1, nB) Then Return
-            Dim nX As New IGH_QuickCastTable
-            Dim [oR] As New List(Of IGH_QuickCast)(Math.Min(nA.Count, nB.Count))
+            If Not DA.GetDataList(Of IGH_QuickCast)(0, setA) Then Return
+            If Not DA.GetDataList(Of IGH_QuickCast)(1, setB) Then Return
+            Dim lookup As New IGH_QuickCastTable
+            Dim result As New List(Of IGH_QuickCast)(Math.Min(setA.Count, setB.Count))
 
             ' A is reduced to its distinct values so they can be looked up.
-            For i As Integer = 0 To nA.Count - 1
-                If nA(i) Is Nothing Then Continue For
-                If nX.IsDefined(nA(i)) Then Continue For
-                nX.AddItem(nA(i))
+            For i As Integer = 0 To setA.Count - 1
+                If setA(i) Is Nothing Then Continue For
+                If lookup.IsDefined(setA(i)) Then Continue For
+                lookup.AddItem(setA(i))
             Next
             ' The output keeps B's order. Duplicates in B that occur in A are all added, so A={1}
             ' and B={1,1} give {1,1}.
-            For i As Integer = 0 To nB.Count - 1
-                If nB(i) Is Nothing Then Continue For
-                If Not nX.IsDefined(nB(i)) Then Continue For
-                [oR].Add(nB(i))
+            For i As Integer = 0 To setB.Count - 1
+                If setB(i) Is Nothing Then Continue For
+                If Not lookup.IsDefined(setB(i)) Then Continue For
+                result.Add(setB(i))
             Next
 
-            DA.SetDataList(0, [oR])
+            DA.SetDataList(0, result)
 
         End Sub
 
@@ -114,28 +114,28 @@ Namespace SetComponents
 
             Dim result As IGH_QuickCastTable = New IGH_QuickCastTable()
 
-            Dim writeIndex As Integer = 0
+            Dim seedIndex As Integer = 0
 
             'If there are any instances of the first input, add them to the result set.
-            For writeIndex = 0 To Me.Params.Input.Count - 1
+            For seedIndex = 0 To Me.Params.Input.Count - 1
                 Dim input As New List(Of IGH_QuickCast)
                 ' Inputs without data are skipped, so the first input that does deliver data seeds
                 ' the result.
-                If Not DA.GetDataList(Of IGH_QuickCast)(writeIndex, input) Then Continue For
+                If Not DA.GetDataList(Of IGH_QuickCast)(seedIndex, input) Then Continue For
                 For i As Integer = 0 To input.Count - 1
                     Dim item As IGH_QuickCast = input(i)
                     If item Is Nothing Then Continue For
                     If result.IsDefined(item) Then Continue For
                     result.AddItem(item)
                 Next
-                ' Exit For leaves writeIndex on the seeding input, so the narrowing loop starts
-                ' just after it. If no input delivers data, writeIndex ends at Params.Input.Count,
+                ' Exit For leaves seedIndex on the seeding input, so the narrowing loop starts
+                ' just after it. If no input delivers data, seedIndex ends at Params.Input.Count,
                 ' the narrowing loop does not run, and the output is empty.
                 Exit For
             Next
 
             'Go through the input list. If an item exists in both result and the current input set, copy it over to the next result set.
-            For j As Integer = writeIndex + 1 To Me.Params.Input.Count - 1
+            For j As Integer = seedIndex + 1 To Me.Params.Input.Count - 1
                 Dim input As New List(Of IGH_QuickCast)
                 If Not DA.GetDataList(Of IGH_QuickCast)(j, input) Then Continue For
                 ' An empty later input is skipped instead of clearing the result.
