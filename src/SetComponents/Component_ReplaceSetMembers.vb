@@ -61,18 +61,18 @@ Namespace SetComponents
       If _new.Count() = 0 Then
 
         For i As Integer = 0 To _set.Count - 1
-          ' match stays True only when the member equals no F item, and only those members are
+          ' keep stays True only when the member equals no F item, and only those members are
           ' kept.
-          Dim match As Boolean = True
+          Dim keep As Boolean = True
 
           For j As Integer = 0 To _old.Count() - 1
             If _set(i).QC_CompareTo(_old(j)) = 0 Then
-              match = False
+              keep = False
               Exit For
             End If
           Next
 
-          If match Then
+          If keep Then
             result.Add(_set(i))
           End If
         Next
