@@ -10,7 +10,7 @@ Namespace OperatorComponents
     ''' Reciprocal of 255, so multiplying by it divides by 255. A channel of 200 divided by 2 is
     ''' 100, which then becomes about 0.392.
     ''' </summary>
-    Private Shared _255 As Double = 1 / 255
+    Private Shared OneOver255 As Double = 1 / 255
 
 #Region "Construction"
 
@@ -106,7 +106,7 @@ Namespace OperatorComponents
       Dim green As Double = A.G / B
       Dim blue As Double = A.B / B
 
-      Return ColourUtil.ColourFromARGB(alpha * _255, red * _255, green * _255, blue * _255)
+      Return ColourUtil.ColourFromARGB(alpha * OneOver255, red * OneOver255, green * OneOver255, blue * OneOver255)
     End Function
 
   End Class
