@@ -116,22 +116,22 @@ Public Class Component_Extremes
         Select Case QC_type_of_stuff
             Case GH_QuickCastType.GH_QCT_boolean
 
-                ' outvalue_max ends as the AND of all items and goes to output 0 (minimum).
-                ' outvalue_min ends as the OR and goes to output 1 (maximum). For example, True
+                ' outvalue_min ends as the AND of all items and goes to output 0 (minimum).
+                ' outvalue_max ends as the OR and goes to output 1 (maximum). For example, True
                 ' and False give False and True.
-                Dim outvalue_max As Boolean = True
-                Dim outvalue_min As Boolean = False
+                Dim outvalue_min As Boolean = True
+                Dim outvalue_max As Boolean = False
                 For i = 0 To stuff.Count - 1
                     Dim item_value As Boolean = stuff(i).QC_Bool
 
                     If item_value Then ' is true
-                        outvalue_min = True
+                        outvalue_max = True
                     Else ' is false
-                        outvalue_max = False ' We turn that with the first false, then we keep this false
+                        outvalue_min = False ' We turn that with the first false, then we keep this false
                     End If
                 Next
-                DA.SetData(0, outvalue_max)
-                DA.SetData(1, outvalue_min)
+                DA.SetData(0, outvalue_min)
+                DA.SetData(1, outvalue_max)
 
 
             Case GH_QuickCastType.GH_QCT_int
