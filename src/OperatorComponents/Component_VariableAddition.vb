@@ -57,7 +57,7 @@ Namespace OperatorComponents
     Protected Overrides Sub SolveInstance(DA As IGH_DataAccess)
       DA.DisableGapLogic()
 
-      Dim one_more As SummationList = New SummationList()
+      Dim total As SummationList = New SummationList()
       Dim [error] As String = Nothing
       Dim initial_pass As Boolean = True
       ' Inputs are added in order from A onward. Empty or null inputs are skipped, so a gap does
@@ -69,7 +69,7 @@ Namespace OperatorComponents
 
         ' The first incompatible value aborts the whole solution with its message, and no result
         ' is set.
-        If Not one_more.AddValue(data, [error]) Then
+        If Not total.AddValue(data, [error]) Then
           AddRuntimeMessage(GH_RuntimeMessageLevel.Error, [error])
           Return
         End If
@@ -78,7 +78,7 @@ Namespace OperatorComponents
       Next
 
       ' If every input was empty, the total never got a type and Goo returns Nothing.
-      DA.SetData(0, one_more.Goo)
+      DA.SetData(0, total.Goo)
     End Sub
 
     Public Function CanInsertParameter(side As GH_ParameterSide, index As Integer) As Boolean Implements IGH_VariableParameterComponent.CanInsertParameter
