@@ -204,8 +204,7 @@ Namespace OperatorComponents
         Friend Shared Function StringToQC(s As String) As IGH_QuickCast
             Dim p As New GH_ExpressionParser(False)
             ' The text is rewritten by the syntax writer before the parser sees it.
-            Dim ss As String = GH_ExpressionSyntaxWriter.RewriteAll(s)
-            Dim v As GH_Variant = p.Evaluate(ss)
+            Dim v As GH_Variant = p.Evaluate(GH_ExpressionSyntaxWriter.RewriteAll(s))
             If v Is Nothing Then Return Nothing
             Select Case v.Type
                 Case GH_VariantType.null
