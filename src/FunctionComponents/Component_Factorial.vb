@@ -55,16 +55,15 @@ Namespace FunctionComponents
             Try
                 ' Fits up to 12! = 479001600; 13! overflows, and the checked multiplication throws
                 ' into the fallback below.
-                Dim _F32 As Integer = Int32Factorial(tN)
-                DA.SetData(0, New GH_Integer(_F32))
+                DA.SetData(0, New GH_Integer(Int32Factorial(tN)))
             Catch ex As Exception
-                ' Try F64
+                ' Try Double
                 Try
                     ' A double keeps factorials finite up to 170!, though large results are
                     ' rounded rather than exact.
-                    Dim _F64 As Double = DoubleFactorial(tN)
-                    If Double.IsInfinity(_F64) Then Throw New OverflowException()
-                    DA.SetData(0, New GH_Number(_F64))
+                    Dim result As Double = DoubleFactorial(tN)
+                    If Double.IsInfinity(result) Then Throw New OverflowException()
+                    DA.SetData(0, New GH_Number(result))
                 Catch ex2 As Exception
                     AddRuntimeMessage(GH_RuntimeMessageLevel.Error, String.Format("Factorial too big to be computed ({0}!)", tN))
                 End Try
@@ -91,18 +90,18 @@ Namespace FunctionComponents
 
         Private Function DoubleFactorial(ByVal F As Integer) As Double
             ' Starts from N and multiplies by N-1 down to 1 in double arithmetic.
-            Dim _f64 As Double = F
+            Dim product As Double = F
             If (F > 0) Then
                 For tCount As Integer = F - 1 To 1 Step -1
-                    _f64 *= tCount
+                    product *= tCount
                 Next
             Else
                 For tCount As Integer = F + 1 To -1
-                    _f64 *= tCount
+                    product *= tCount
                 Next
             End If
 
-            Return _f64
+            Return product
         End Function
 #End Region
 

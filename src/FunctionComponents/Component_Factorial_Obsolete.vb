@@ -33,39 +33,39 @@ Namespace FunctionComponents
         Protected Overrides Sub SolveInstance(DA As IGH_DataAccess)
 
             ' Get input
-            Dim t_Nobj As Integer = -1
+            Dim n As Integer = -1
             ' Missing or negative input leaves the output empty.
-            If (Not DA.GetData(0, t_Nobj)) Then Return
-            If (t_Nobj < 0) Then Return
+            If (Not DA.GetData(0, n)) Then Return
+            If (n < 0) Then Return
             ' 0! is 1 by definition; the loops below would give 0 for this input.
-            If (t_Nobj = 0) Then
+            If (n = 0) Then
                 DA.SetData(0, 1)
                 Return
             End If
 
             ' Widened to Int64 so results past the Int32 range, up to 20!, can be computed.
-            Dim _N As Int64 = t_Nobj
+            Dim product As Int64 = n
 
             ' Compute
             Try
-                If (_N > 0) Then
+                If (product > 0) Then
                     ' Multiplies N by N-1 down to 1, e.g. 5 → 5·4·3·2·1 = 120.
-                    For t_i As Int64 = _N - 1 To 1 Step -1
-                        _N *= t_i
+                    For i As Int64 = product - 1 To 1 Step -1
+                        product *= i
                     Next
                 Else
-                    For t_i As Int64 = _N + 1 To -1
-                        _N *= t_i
+                    For i As Int64 = product + 1 To -1
+                        product *= i
                     Next
                 End If
             Catch ex As Exception
                 ' Reached when the checked Int64 multiplication throws, e.g. for 21!.
-                AddRuntimeMessage(GH_RuntimeMessageLevel.Error, String.Format("Factorial resulted in mathematical overflow ({0}!)", t_Nobj))
+                AddRuntimeMessage(GH_RuntimeMessageLevel.Error, String.Format("Factorial resulted in mathematical overflow ({0}!)", n))
                 Return
             End Try
 
             ' Set output
-            DA.SetData(0, _N)
+            DA.SetData(0, product)
 
         End Sub
 
