@@ -87,7 +87,7 @@ Public Class Component_Jitter
     res_ndx = New Integer(lst.Count - 1) {}
 
     Dim i As Integer
-    Dim ppc As Double
+    Dim weight As Double
     Dim min_ndx, max_ndx As Integer
 
     ' Assign a random number to each item in the list
@@ -101,7 +101,7 @@ Public Class Component_Jitter
       max_ndx = Convert.ToInt32(Min(i + path_length, lst.Count))
 
       ' Generate a random weight
-      ppc = lst_rng.[Next](min_ndx, max_ndx)
+      weight = lst_rng.[Next](min_ndx, max_ndx)
 
       ' Note that we could have just as good added the
       ' non-random item index, or a random binary sorting
@@ -109,7 +109,7 @@ Public Class Component_Jitter
       ' a relevant weight while still keeping the entire
       ' array pseudo-random.
 
-      lst_wgt.Add(ppc)
+      lst_wgt.Add(weight)
       ' res_ndx starts as the identity, so after sorting it gives, for each output position, the
       ' input index of the item placed there.
       res_ndx(i) = i

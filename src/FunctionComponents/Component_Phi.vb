@@ -28,18 +28,18 @@ Namespace FunctionComponents
         ' Compute
         Protected Overrides Function PerformOperation(x As Double) As Double
 
-            Dim _phi As Double = 0.0
+            Dim result As Double = 0.0
             ' Evaluated left to right: x·0.5 cannot overflow, but multiplying by about 3.236
             ' overflows once |x| exceeds about 1.11e308, and the clamp below catches it.
-            _phi = x * 0.5 * (1.0 + Math.Sqrt(5.0))
+            result = x * 0.5 * (1.0 + Math.Sqrt(5.0))
 
             ' Check for infinites
-            If (Double.IsPositiveInfinity(_phi)) Then
+            If (Double.IsPositiveInfinity(result)) Then
                 Return Double.MaxValue
-            ElseIf (Double.IsNegativeInfinity(_phi)) Then
+            ElseIf (Double.IsNegativeInfinity(result)) Then
                 Return Double.MinValue
             Else
-                Return _phi
+                Return result
             End If
         End Function
 

@@ -26,17 +26,17 @@ Namespace FunctionComponents
 
         ' Compute
         Protected Overrides Function PerformOperation(x As Double) As Double
-            Dim _pi As Double = 0.0
+            Dim result As Double = 0.0
             ' Factors above about 5.72e307 in magnitude overflow to infinity, which is clamped
             ' below.
-            _pi = x * Math.PI
+            result = x * Math.PI
             ' Check for infinites
-            If (Double.IsPositiveInfinity(_pi)) Then
+            If (Double.IsPositiveInfinity(result)) Then
                 Return Double.MaxValue
-            ElseIf (Double.IsNegativeInfinity(_pi)) Then
+            ElseIf (Double.IsNegativeInfinity(result)) Then
                 Return Double.MinValue
             Else
-                Return _pi
+                Return result
             End If
         End Function
 
