@@ -45,8 +45,7 @@ Namespace FunctionComponents
       ' output type depends on the sign.
       If x = 0 Then Return 0
       If x < 0 Then
-        Dim tmp As New Complex(x, 0)
-        Return tmp.SquareRoot
+        Return New Complex(x, 0).SquareRoot
       End If
       Return Math.Sqrt(x)
     End Function
@@ -56,8 +55,7 @@ Namespace FunctionComponents
       If x = 0 Then Return 0.0
       If x < 0 Then
         ' A negative number gives a Complex result here instead of NaN.
-        Dim tmp As New Complex(x, 0)
-        Return tmp.SquareRoot
+        Return New Complex(x, 0).SquareRoot
       End If
       Return Math.Sqrt(x)
     End Function

@@ -41,16 +41,13 @@ Public Class OperatorSign
     End Function
     Protected Overrides Function Func_Cpx(x As Types.Complex) As Object
         ' Both parts are negated, giving -z, not the conjugate.
-        Dim comp As Types.Complex = New Types.Complex(-x.Real, -x.Imaginary)
-        Return comp
+        Return New Types.Complex(-x.Real, -x.Imaginary)
     End Function
     Protected Overrides Function Func_Pt(p As Point3d) As Object
-        Dim pNeg As Point3d = New Point3d(-p.X, -p.Y, -p.Z)
-        Return pNeg
+        Return New Point3d(-p.X, -p.Y, -p.Z)
     End Function
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
-        Dim pNeg As Vector3d = New Vector3d(-p.X, -p.Y, -p.Z)
-        Return pNeg
+        Return New Vector3d(-p.X, -p.Y, -p.Z)
     End Function
     Protected Overrides Function Func_Dom(x As Interval) As Object
         ' Interval is a structure, so x is a local copy and the caller's interval stays as it was.
@@ -97,16 +94,13 @@ Public Class OperatorAbsolute
     End Function
     Protected Overrides Function Func_Cpx(x As Types.Complex) As Object
         ' Takes the absolute value of each part, not the modulus: -3 - 4i gives 3 + 4i, not 5.
-        Dim comp As Types.Complex = New Types.Complex(System.Math.Abs(x.Real), System.Math.Abs(x.Imaginary))
-        Return comp
+        Return New Types.Complex(System.Math.Abs(x.Real), System.Math.Abs(x.Imaginary))
     End Function
     Protected Overrides Function Func_Pt(p As Point3d) As Object
-        Dim pAbs As Point3d = New Point3d(System.Math.Abs(p.X), System.Math.Abs(p.Y), System.Math.Abs(p.Z))
-        Return pAbs
+        Return New Point3d(System.Math.Abs(p.X), System.Math.Abs(p.Y), System.Math.Abs(p.Z))
     End Function
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
-        Dim pAbs As Vector3d = New Vector3d(System.Math.Abs(p.X), System.Math.Abs(p.Y), System.Math.Abs(p.Z))
-        Return pAbs
+        Return New Vector3d(System.Math.Abs(p.X), System.Math.Abs(p.Y), System.Math.Abs(p.Z))
     End Function
     Protected Overrides Function Func_Dom(x As Interval) As Object
         ' Each end is taken on its own, so [-2, 1] becomes [2, 1], a decreasing interval.
@@ -177,16 +171,14 @@ Public Class FuncOneOverX
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim c As Point3d = New Point3d(x, y, z)
-        Return c
+        Return New Point3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim c As Vector3d = New Vector3d(x, y, z)
-        Return c
+        Return New Vector3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Dom(x As Interval) As Object

@@ -65,16 +65,14 @@ Public Class FuncSin
         Dim x As Double = System.Math.Sin(p.X)
         Dim y As Double = System.Math.Sin(p.Y)
         Dim z As Double = System.Math.Sin(p.Z)
-        Dim pSin As Point3d = New Point3d(x, y, z)
-        Return pSin
+        Return New Point3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
         Dim x As Double = System.Math.Sin(p.X)
         Dim y As Double = System.Math.Sin(p.Y)
         Dim z As Double = System.Math.Sin(p.Z)
-        Dim pSin As Vector3d = New Vector3d(x, y, z)
-        Return pSin
+        Return New Vector3d(x, y, z)
     End Function
 
     ''' <summary>
@@ -86,8 +84,7 @@ Public Class FuncSin
         Dim t1 As Double
         t0 = System.Math.Sin(x.T0)
         t1 = System.Math.Sin(x.T1)
-        Dim domain As Interval = New Interval(t0, t1)
-        Return domain
+        Return New Interval(t0, t1)
     End Function
 
 End Class
@@ -149,16 +146,14 @@ Public Class FuncSinc
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim pSin As Point3d = New Point3d(x, y, z)
-        Return pSin
+        Return New Point3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim pSin As Vector3d = New Vector3d(x, y, z)
-        Return pSin
+        Return New Vector3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Dom(x As Interval) As Object
@@ -166,8 +161,7 @@ Public Class FuncSinc
         ' straddles zero.
         Dim t0 As Double = Func_Num(x.T0)
         Dim t1 As Double = Func_Num(x.T1)
-        Dim domain As Interval = New Interval(t0, t1)
-        Return domain
+        Return New Interval(t0, t1)
     End Function
 
 End Class
@@ -220,16 +214,14 @@ Public Class FuncCos
         Dim x As Double = System.Math.Cos(p.X)
         Dim y As Double = System.Math.Cos(p.Y)
         Dim z As Double = System.Math.Cos(p.Z)
-        Dim pSin As Point3d = New Point3d(x, y, z)
-        Return pSin
+        Return New Point3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
         Dim x As Double = System.Math.Cos(p.X)
         Dim y As Double = System.Math.Cos(p.Y)
         Dim z As Double = System.Math.Cos(p.Z)
-        Dim pSin As Vector3d = New Vector3d(x, y, z)
-        Return pSin
+        Return New Vector3d(x, y, z)
     End Function
 
     ''' <summary>
@@ -238,8 +230,7 @@ Public Class FuncCos
     Protected Overrides Function Func_Dom(x As Interval) As Object
         Dim t0 As Double = System.Math.Cos(x.T0)
         Dim t1 As Double = System.Math.Cos(x.T1)
-        Dim domain As Interval = New Interval(t0, t1)
-        Return domain
+        Return New Interval(t0, t1)
     End Function
 
 End Class
@@ -295,16 +286,14 @@ Public Class FuncTan
         Dim x As Double = System.Math.Tan(p.X)
         Dim y As Double = System.Math.Tan(p.Y)
         Dim z As Double = System.Math.Tan(p.Z)
-        Dim pSin As Point3d = New Point3d(x, y, z)
-        Return pSin
+        Return New Point3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
         Dim x As Double = System.Math.Tan(p.X)
         Dim y As Double = System.Math.Tan(p.Y)
         Dim z As Double = System.Math.Tan(p.Z)
-        Dim pSin As Vector3d = New Vector3d(x, y, z)
-        Return pSin
+        Return New Vector3d(x, y, z)
     End Function
 
     ''' <summary>
@@ -314,8 +303,7 @@ Public Class FuncTan
     Protected Overrides Function Func_Dom(x As Interval) As Object
         Dim t0 As Double = System.Math.Tan(x.T0)
         Dim t1 As Double = System.Math.Tan(x.T1)
-        Dim domain As Interval = New Interval(t0, t1)
-        Return domain
+        Return New Interval(t0, t1)
     End Function
 
 End Class
@@ -389,24 +377,21 @@ Public Class FuncASin
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim pSin As Point3d = New Point3d(x, y, z)
-        Return pSin
+        Return New Point3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim pSin As Vector3d = New Vector3d(x, y, z)
-        Return pSin
+        Return New Vector3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Dom(x As Interval) As Object
         ' Arcsine is increasing, so the mapped ends keep their order.
         Dim t0 As Double = Func_Num(x.T0)
         Dim t1 As Double = Func_Num(x.T1)
-        Dim domain As Interval = New Interval(t0, t1)
-        Return domain
+        Return New Interval(t0, t1)
     End Function
 
 End Class
@@ -474,24 +459,21 @@ Public Class FuncACos
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim pSin As Point3d = New Point3d(x, y, z)
-        Return pSin
+        Return New Point3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim pSin As Vector3d = New Vector3d(x, y, z)
-        Return pSin
+        Return New Vector3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Dom(x As Interval) As Object
         ' Arccosine is decreasing, so [0, 1] maps to the reversed interval [π/2, 0].
         Dim t0 As Double = Func_Num(x.T0)
         Dim t1 As Double = Func_Num(x.T1)
-        Dim domain As Interval = New Interval(t0, t1)
-        Return domain
+        Return New Interval(t0, t1)
     End Function
 
 End Class
@@ -552,23 +534,20 @@ Public Class FuncATan
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim pSin As Point3d = New Point3d(x, y, z)
-        Return pSin
+        Return New Point3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Vec(p As Vector3d) As Object
         Dim x As Double = Func_Num(p.X)
         Dim y As Double = Func_Num(p.Y)
         Dim z As Double = Func_Num(p.Z)
-        Dim pSin As Vector3d = New Vector3d(x, y, z)
-        Return pSin
+        Return New Vector3d(x, y, z)
     End Function
 
     Protected Overrides Function Func_Dom(x As Interval) As Object
         Dim t0 As Double = Func_Num(x.T0)
         Dim t1 As Double = Func_Num(x.T1)
-        Dim domain As Interval = New Interval(t0, t1)
-        Return domain
+        Return New Interval(t0, t1)
     End Function
 
 End Class
