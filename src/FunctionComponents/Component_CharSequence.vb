@@ -75,8 +75,7 @@ Public Class Component_CharSequence
     Dim list As New List(Of GH_String)
     ' One tag per count, in the order the pattern yields them.
     For i As Integer = 1 To count
-      Dim tag As New GH_String(str_pat.[Next]())
-      list.Add(tag)
+      list.Add(New GH_String(str_pat.[Next]()))
     Next i
 
     DA.SetDataList(0, list)

@@ -763,8 +763,7 @@ Public Class FuncToDegrees
         If Not DA.GetData(0, radian) Then Return
 
         'Compute script
-        Dim degree As Double = Rhino.RhinoMath.ToDegrees(radian)
-        DA.SetData(0, degree)
+        DA.SetData(0, Rhino.RhinoMath.ToDegrees(radian))
     End Sub
 
 End Class
@@ -815,8 +814,7 @@ Public Class FuncToRadians
         If Not DA.GetData(0, degree) Then Return
 
         'Compute script
-        Dim radian As Double = Rhino.RhinoMath.ToRadians(degree)
-        DA.SetData(0, radian)
+        DA.SetData(0, Rhino.RhinoMath.ToRadians(degree))
     End Sub
 
 End Class
