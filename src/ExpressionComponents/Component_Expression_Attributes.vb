@@ -41,14 +41,14 @@ Namespace ExpressionComponents
         Private Function LayoutExpressionBox() As RectangleF
             ' Height is 20 per port on the busier side, at least 24. Three inputs and one output
             ' give 60; one input gives 20, raised to 24.
-            Dim portWidth As Integer = Math.Max(Owner.Params.Input.Count, Owner.Params.Output.Count) * 20
-            portWidth = Math.Max(portWidth, 24)
+            Dim boxHeight As Integer = Math.Max(Owner.Params.Input.Count, Owner.Params.Output.Count) * 20
+            boxHeight = Math.Max(boxHeight, 24)
 
             ' Width is the text width in the console font plus 16 padding, and the box is centred
             ' on the pivot.
             Dim textWidth As Integer = GH_FontServer.StringWidth(Component.Expression, GH_FontServer.Console) + 16
 
-            Dim box As New RectangleF(Pivot.X - 0.5F * textWidth, Pivot.Y - 0.5F * portWidth, textWidth, portWidth)
+            Dim box As New RectangleF(Pivot.X - 0.5F * textWidth, Pivot.Y - 0.5F * boxHeight, textWidth, boxHeight)
             Return GH_Convert.ToRectangle(box)
         End Function
 
