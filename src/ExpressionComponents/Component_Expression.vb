@@ -183,8 +183,7 @@ Namespace ExpressionComponents
             editor.Expression = Expression
             GH_WindowsFormUtil.CenterFormOnCursor(editor, True)
 
-            Dim result As DialogResult = editor.ShowDialog(Instances.DocumentEditor)
-            If result = DialogResult.OK Then
+            If editor.ShowDialog(Instances.DocumentEditor) = DialogResult.OK Then
                 RecordUndoEvent("Change Expression")
                 Expression = editor.Expression
                 If Expression Is Nothing Then Expression = String.Empty

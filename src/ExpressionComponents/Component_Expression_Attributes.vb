@@ -118,9 +118,9 @@ Namespace ExpressionComponents
                     ' Only the first output gets a grip.
                     capsule.AddOutputGrip(Owner.Params.Output(0).Attributes.OutputGrip.Y)
 
-                    capsule.Render(graphics, Selected, CType(Owner, IGH_ActiveObject).Locked, CType(Owner, IGH_PreviewObject).Hidden)
+                    capsule.Render(graphics, Selected, Owner.Locked, CType(Owner, IGH_PreviewObject).Hidden)
 
-                    Dim style As GH_PaletteStyle = GH_CapsuleRenderEngine.GetImpliedStyle(capsule.Palette, Selected, CType(Owner, IGH_ActiveObject).Locked, CType(Owner, IGH_PreviewObject).Hidden)
+                    Dim style As GH_PaletteStyle = GH_CapsuleRenderEngine.GetImpliedStyle(capsule.Palette, Selected, Owner.Locked, CType(Owner, IGH_PreviewObject).Hidden)
                     GH_ComponentAttributes.RenderComponentParameters(canvas, graphics, Owner, style)
 
                     'Render text if at high enough zoom level
