@@ -142,29 +142,29 @@ Namespace ExpressionComponentsObsolete
       End Set
     End Property
     Public Sub DisplayExpressionEditor()
-      Dim gh_ee = New GH_ExpressionEditor
-      gh_ee.PreviewDelegate = AddressOf ExpressionEditorPreviewButtonClicked
+      Dim editor = New GH_ExpressionEditor
+      editor.PreviewDelegate = AddressOf ExpressionEditorPreviewButtonClicked
       ' Local variables.
       Dim vips = VariantInputParameters()
       For Each p As VariantParameter In vips
         ' The editor gets the first volatile value of each input as a sample. An input with no
         ' data gets an empty variant.
-        Dim it = p.VolatileData.FirstItem(True)
-        If it Is Nothing Then
-          gh_ee.Variables.Add(p.NickName, New GH_Variant())
+        Dim firstItem = p.VolatileData.FirstItem(True)
+        If firstItem Is Nothing Then
+          editor.Variables.Add(p.NickName, New GH_Variant())
         Else
-          gh_ee.Variables.Add(p.NickName, it.Value)
+          editor.Variables.Add(p.NickName, firstItem.Value)
         End If
       Next
       ' Input data.
-      gh_ee.Expression = Me.m_expression
+      editor.Expression = Me.m_expression
       ' Show the dialog. If accepted, update expression and recompute.
-      GH_WindowsFormUtil.CenterFormOnCursor(gh_ee, True)
-      Dim rc = gh_ee.ShowDialog(Grasshopper.Instances.DocumentEditor)
+      GH_WindowsFormUtil.CenterFormOnCursor(editor, True)
+      Dim rc = editor.ShowDialog(Grasshopper.Instances.DocumentEditor)
       If (rc = System.Windows.Forms.DialogResult.OK) Then
-        Me.Expression = gh_ee.Expression
+        Me.Expression = editor.Expression
       End If
-      gh_ee.Dispose()
+      editor.Dispose()
 
       ' This runs even when the dialog is cancelled, so outputs left over from a preview are
       ' recomputed with the stored expression.
@@ -175,7 +175,7 @@ Namespace ExpressionComponentsObsolete
       ' The preview runs a full solution with the unsaved text. It swaps it into m_expression,
       ' clears the cached symbols so SolveInstance parses it, and then restores the stored
       ' expression.
-      Dim local As System.String = Me.m_expression
+      Dim storedExpression As System.String = Me.m_expression
       Me.m_expression = sExpression
 
       ' An empty preview becomes Nothing, so SolveInstance exits early instead of parsing an empty
@@ -186,7 +186,7 @@ Namespace ExpressionComponentsObsolete
 
       Me.m_queue = Nothing
       Me.ExpireSolution(True)
-      Me.m_expression = local
+      Me.m_expression = storedExpression
       ' Clearing the queue again drops the symbols parsed from the preview text. Without this, the
       ' next solve would keep evaluating the preview after the dialog closes.
       Me.m_queue = Nothing
@@ -249,24 +249,24 @@ Namespace ExpressionComponentsObsolete
         Dim output = parser.Evaluate(Me.m_queue)
         ' Handle output.
         If (output.Type = GH_VariantType.[null]) Then
-          Dim n = ""
+          Dim valueText = ""
           For Each v In values
-            n += String.Format(" {0},", v.ToString())
+            valueText += String.Format(" {0},", v.ToString())
           Next
-          n = n.TrimEnd(",".ToCharArray())
+          valueText = valueText.TrimEnd(",".ToCharArray())
           DA.SetData(0, Nothing)
-          Me.AddRuntimeMessage(GH_RuntimeMessageLevel.Warning, String.Format("Equation failed to return a value for: {0}", n))
+          Me.AddRuntimeMessage(GH_RuntimeMessageLevel.Warning, String.Format("Equation failed to return a value for: {0}", valueText))
           Return
         End If
         DA.SetData(0, output.ToGoo())
       Catch ex As Exception
         ' Handle the exception.
-        Dim n = ""
+        Dim valueText = ""
         For Each v In values
-          n += String.Format(" {0},", v.ToString())
+          valueText += String.Format(" {0},", v.ToString())
         Next
-        n = n.TrimEnd(",".ToCharArray())
-        Me.AddRuntimeMessage(GH_RuntimeMessageLevel.Error, String.Format("Expression generated an error for ({0}): {1}", n, ex.Message))
+        valueText = valueText.TrimEnd(",".ToCharArray())
+        Me.AddRuntimeMessage(GH_RuntimeMessageLevel.Error, String.Format("Expression generated an error for ({0}): {1}", valueText, ex.Message))
       End Try
     End Sub
 
@@ -514,10 +514,10 @@ Namespace ExpressionComponentsObsolete
       If (strFunction Is Nothing) Then Return
       If (strFunction.Length = 0) Then Return
 
-      Dim expression = New GH_ExpressionParser
+      Dim parser = New GH_ExpressionParser
       Try
-        expression.AddVariable("x", dblX)
-        Dim result = expression.Evaluate(strFunction)
+        parser.AddVariable("x", dblX)
+        Dim result = parser.Evaluate(strFunction)
         ' Only numeric results reach the output, as a Double; anything else reports the x that
         ' produced it.
         If (result.IsNumeric) Then
