@@ -145,8 +145,7 @@ Namespace ExpressionComponentsObsolete
       Dim editor = New GH_ExpressionEditor
       editor.PreviewDelegate = AddressOf ExpressionEditorPreviewButtonClicked
       ' Local variables.
-      Dim vips = VariantInputParameters()
-      For Each p As VariantParameter In vips
+      For Each p As VariantParameter In VariantInputParameters()
         ' The editor gets the first volatile value of each input as a sample. An input with no
         ' data gets an empty variant.
         Dim firstItem = p.VolatileData.FirstItem(True)
@@ -160,8 +159,7 @@ Namespace ExpressionComponentsObsolete
       editor.Expression = Me.m_expression
       ' Show the dialog. If accepted, update expression and recompute.
       GH_WindowsFormUtil.CenterFormOnCursor(editor, True)
-      Dim rc = editor.ShowDialog(Grasshopper.Instances.DocumentEditor)
-      If (rc = System.Windows.Forms.DialogResult.OK) Then
+      If (editor.ShowDialog(Grasshopper.Instances.DocumentEditor) = System.Windows.Forms.DialogResult.OK) Then
         Me.Expression = editor.Expression
       End If
       editor.Dispose()
@@ -234,8 +232,7 @@ Namespace ExpressionComponentsObsolete
       If Me.m_queue Is Nothing Then
         ' The expression is rewritten and parsed only when no queue is cached. Later iterations
         ' build a fresh parser but reuse these symbols.
-        Dim input = GH_ExpressionSyntaxWriter.RewriteAll(Me.m_expression)
-        parser.CacheSymbols(input)
+        parser.CacheSymbols(GH_ExpressionSyntaxWriter.RewriteAll(Me.m_expression))
         Me.m_queue = parser.CachedSymbols()
       End If
 
