@@ -128,13 +128,13 @@ Namespace ArrayComponents
             Case PaddingMode.RepeatWrapped
               Dim rebuilt As New List(Of Types.IGH_Goo)()
               ' Starts at -1 so the first pass steps to index 0.
-              Dim freebie As Integer = -1
+              Dim itemIndex As Integer = -1
               For ip As Integer = 0 To longest - 1
-                freebie += 1
+                itemIndex += 1
                 ' After the last item, start again at the first. Example: a, b, c grown to 7 gives
                 ' a, b, c, a, b, c, a.
-                If (freebie >= list.Count) Then freebie = 0
-                rebuilt.Add(list(freebie))
+                If (itemIndex >= list.Count) Then itemIndex = 0
+                rebuilt.Add(list(itemIndex))
               Next
 
               DA.SetDataList(i, rebuilt)
@@ -142,21 +142,21 @@ Namespace ArrayComponents
 
             Case PaddingMode.RepeatFlipped
               Dim rebuilt As New List(Of Types.IGH_Goo)()
-              Dim freebie As Integer = -1
+              Dim itemIndex As Integer = -1
               Dim movingUp As Boolean = True
               For ip As Integer = 0 To longest - 1
                 If movingUp Then
-                  freebie += 1
+                  itemIndex += 1
                   ' Turning points are not repeated. Example: a, b, c grown to 8 gives a, b, c, b,
                   ' a, b, c, b.
-                  If (freebie >= list.Count) Then freebie = Math.Max(list.Count - 2, 0) : movingUp = False
+                  If (itemIndex >= list.Count) Then itemIndex = Math.Max(list.Count - 2, 0) : movingUp = False
                 Else
-                  freebie -= 1
+                  itemIndex -= 1
                   ' Math.Max above and Math.Min here keep a one-item list at index 0 in both
                   ' directions, and a two-item list alternates a, b, a, b.
-                  If (freebie < 0) Then freebie = Math.Min(1, list.Count - 1) : movingUp = True
+                  If (itemIndex < 0) Then itemIndex = Math.Min(1, list.Count - 1) : movingUp = True
                 End If
-                rebuilt.Add(list(freebie))
+                rebuilt.Add(list(itemIndex))
               Next
 
               DA.SetDataList(i, rebuilt)

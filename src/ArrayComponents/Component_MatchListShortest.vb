@@ -166,9 +166,9 @@ Namespace ArrayComponents
     End Function
     Public Overrides Function Read(ByVal reader As GH_IO.Serialization.GH_IReader) As Boolean
       ' Files without the key fall back to Trim End, the same default the constructor sets.
-      Dim len As Integer = CType(TrimMode.TrimFromEnd, Int32)
-      reader.TryGetInt32("TrimMode", len)
-      Me.m_mode = CType(len, TrimMode)
+      Dim mode As Integer = CType(TrimMode.TrimFromEnd, Int32)
+      reader.TryGetInt32("TrimMode", mode)
+      Me.m_mode = CType(mode, TrimMode)
       Return MyBase.Read(reader)
     End Function
 
