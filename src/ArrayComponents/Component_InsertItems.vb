@@ -142,12 +142,12 @@ Namespace ArrayComponents
     ''' need no padding. For example, Count 3 with index 6 adds 3 nulls, giving Count 6.
     ''' </summary>
     Private Sub EnsureIndex(ByVal list As List(Of IGH_Goo), ByVal index As Integer)
-      Dim num As Integer = index + 1 - list.Count
-      If num <= 1 Then Return
-      If num = 2 Then
+      Dim shortfall As Integer = index + 1 - list.Count
+      If shortfall <= 1 Then Return
+      If shortfall = 2 Then
         list.Add(Nothing)
       Else
-        Dim v(num - 2) As IGH_Goo
+        Dim v(shortfall - 2) As IGH_Goo
         list.AddRange(v)
       End If
     End Sub

@@ -78,12 +78,12 @@ Namespace ArrayComponents
       ' branches. A wrap tree is read branch by branch, in step with the index tree. Any other
       ' wrap layout leaves batch mode off.
       If (wrapData = 1) Then
-        Dim test As GH_Boolean = DirectCast(Me.Params.Input(2).VolatileData.Branch(0)(0), GH_Boolean)
-        If (IsNothing(test)) Then
+        Dim singleWrap As GH_Boolean = DirectCast(Me.Params.Input(2).VolatileData.Branch(0)(0), GH_Boolean)
+        If (IsNothing(singleWrap)) Then
           Return
         End If
 
-        _wrapLookup.Add(test)
+        _wrapLookup.Add(singleWrap)
         _wrapOptimization = WrapOptimization.SingleValue
       ElseIf (nWrap = 1) Then
         _wrapLookup.AddRange(DirectCast(Me.Params.Input(2).VolatileData.Branch(0), List(Of GH_Boolean)))
@@ -254,7 +254,7 @@ Namespace ArrayComponents
           Next
         Else
 
-          Dim seed As Integer = indices(i).Value
+          Dim index As Integer = indices(i).Value
           Dim wrap As Boolean = False
 
           If (Not Me.ResolveWrapValue(pathIndex, i, wrap)) Then
@@ -265,7 +265,7 @@ Namespace ArrayComponents
             ' Tree o is output o, so the offset from the base output works as it does in
             ' SolveInstance.
             For o As Integer = 0 To trees.Count - 1
-              Dim ii As Integer = seed + (o - Me.m_baseIndex)
+              Dim ii As Integer = index + (o - Me.m_baseIndex)
               ' An empty list is not wrapped, as in SolveInstance, so every index gives null.
               If (wrap AndAlso list.Count > 0) Then ii = GH_MathUtil.WrapInteger(ii, list.Count)
 

@@ -76,16 +76,16 @@ Namespace ArrayComponents
 
       ' A fixed seed makes the same input give the same selection on every solve.
       Dim rnd As New Random(S)
-      Dim hashes(list.Count - 1) As Integer
+      Dim sortKeys(list.Count - 1) As Integer
       Dim indices(list.Count - 1) As Integer
       For i As Integer = 0 To list.Count - 1
-        hashes(i) = rnd.Next()
+        sortKeys(i) = rnd.Next()
         indices(i) = i
       Next
 
       ' Sorting the random keys carries the indices along with them, which shuffles the indices.
       ' Taking the first max of them keeps list.Count - R items, e.g. 5 items with R = 2 keeps 3.
-      Array.Sort(hashes, indices)
+      Array.Sort(sortKeys, indices)
 
       Dim result As New List(Of Types.IGH_Goo)(max)
       For i As Integer = 0 To max - 1

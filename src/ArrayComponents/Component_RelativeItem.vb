@@ -42,8 +42,8 @@ Namespace ArrayComponents
       If Not DA.GetData(1, offsetmask) Then Exit Sub
 
       ' A mask containing any of these words, in any case, ends the iteration with no output.
-      Dim offsetmask_ As String = offsetmask.ToUpperInvariant
-      If offsetmask_.Contains("WRAP") OrElse offsetmask_.Contains("NOWRAP") OrElse offsetmask_.Contains("CLIP") OrElse offsetmask_.Contains("FLIP") Then
+      Dim upperMask As String = offsetmask.ToUpperInvariant
+      If upperMask.Contains("WRAP") OrElse upperMask.Contains("NOWRAP") OrElse upperMask.Contains("CLIP") OrElse upperMask.Contains("FLIP") Then
         DA.DisableGapLogic()
         Exit Sub
       End If

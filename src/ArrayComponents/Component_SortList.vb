@@ -77,14 +77,14 @@ Public Class Component_SortList
     End Function
 
     Public Function CreateParameter(ByVal side As GH_ParameterSide, ByVal index As Integer) As IGH_Param Implements IGH_VariableParameterComponent.CreateParameter
-        Dim param1 As New Param_GenericObject
+        Dim outputParam As New Param_GenericObject
         ' Registers the matching output at the same index, keeping input i paired with output i.
-        Params.RegisterOutputParam(param1, index)
-        Dim param2 As New Param_GenericObject
+        Params.RegisterOutputParam(outputParam, index)
+        Dim inputParam As New Param_GenericObject
         ' Left empty so VariableParameterMaintenance gives it a letter not already used by another
         ' input.
-        param2.NickName = String.Empty
-        Return param2
+        inputParam.NickName = String.Empty
+        Return inputParam
     End Function
 
     Public Function DestroyParameter(ByVal side As GH_ParameterSide, ByVal index As Integer) As Boolean Implements IGH_VariableParameterComponent.DestroyParameter

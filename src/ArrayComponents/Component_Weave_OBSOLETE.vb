@@ -129,14 +129,14 @@ Public Class Component_Weave_OBSOLETE
 #Region "Execute"
     ' (1.2) Execute weave branches
     Dim output As New List(Of IGH_Goo)
-    ' Each pass runs the whole pattern. success stays True only if a pass harvested nothing, and
+    ' Each pass runs the whole pattern. depleted stays True only if a pass harvested nothing, and
     ' that pass is thrown away, so trailing nulls never reach the output. Example: streams
     ' {A,B,C}, {a,b,c,d,e,f} and {X,Y,Z} with pattern {0,1,0,1,2} give the passes A a B b X, then
     ' C c * d Y, then * e * f Z, and then an empty fourth pass that ends the loop.
     While True
 
       ' (0.4b) Collect one pass of the pattern; stop when all streams are depleted.
-      Dim branch As New List(Of IGH_Goo), success As Boolean = True
+      Dim branch As New List(Of IGH_Goo), depleted As Boolean = True
       For Each w In P
         ' An invalid index adds an error on every pass. If no index is valid, nothing is harvested
         ' and the loop ends after the first pass.
@@ -154,13 +154,13 @@ Public Class Component_Weave_OBSOLETE
           Else
             ' Index value is not exhausted. Harvest.
             branch.Add(streams(w)(j))
-            success = False
+            depleted = False
           End If
         End If
       Next
 
       ' (1.2b) If weave depleted, stop. Otherwise add to output
-      If success Then Exit While Else output.AddRange(branch)
+      If depleted Then Exit While Else output.AddRange(branch)
     End While
 #End Region
 
