@@ -222,8 +222,7 @@ Namespace ArrayComponents
 
           Dim obj As Object = src.Branch(pathIndex)(itemIndex)
           If (obj Is Nothing) Then Return (False)
-          Dim test As GH_Boolean = DirectCast(obj, GH_Boolean)
-          wrapValue = test.Value
+          wrapValue = DirectCast(obj, GH_Boolean).Value
           Return (True)
 
         Case Else
@@ -407,26 +406,26 @@ Namespace ArrayComponents
 
       ' Outputs are renamed relative to the base. With five outputs and base 2, the nicknames are
       ' -2, -1, i, +1, +2.
-      DirectCast(Me.Params.Output.Item(m_baseIndex), IGH_InstanceDescription).Name = "Item"
-      DirectCast(Me.Params.Output.Item(m_baseIndex), IGH_InstanceDescription).NickName = "i"
-      DirectCast(Me.Params.Output.Item(m_baseIndex), IGH_InstanceDescription).Description = "Item at {i'}"
+      Me.Params.Output.Item(m_baseIndex).Name = "Item"
+      Me.Params.Output.Item(m_baseIndex).NickName = "i"
+      Me.Params.Output.Item(m_baseIndex).Description = "Item at {i'}"
 
       Dim k As Integer = 0
       For i As Integer = Me.m_baseIndex - 1 To 0 Step -1
         k += 1
         Dim outputParam As IGH_Param = Me.Params.Output.Item(i)
-        DirectCast(outputParam, IGH_InstanceDescription).Name = String.Format("Item -{0}", k)
-        DirectCast(outputParam, IGH_InstanceDescription).NickName = String.Format("-{0}", k)
-        DirectCast(outputParam, IGH_InstanceDescription).Description = String.Format("Item at {{-{0}'}}", k)
+        outputParam.Name = String.Format("Item -{0}", k)
+        outputParam.NickName = String.Format("-{0}", k)
+        outputParam.Description = String.Format("Item at {{-{0}'}}", k)
       Next
 
       k = 0
       For i As Integer = Me.m_baseIndex + 1 To Me.Params.Output.Count - 1
         k += 1
         Dim outputParam As IGH_Param = Me.Params.Output.Item(i)
-        DirectCast(outputParam, IGH_InstanceDescription).Name = String.Format("Item +{0}", k)
-        DirectCast(outputParam, IGH_InstanceDescription).NickName = String.Format("+{0}", k)
-        DirectCast(outputParam, IGH_InstanceDescription).Description = String.Format("Item at {{+{0}'}}", k)
+        outputParam.Name = String.Format("Item +{0}", k)
+        outputParam.NickName = String.Format("+{0}", k)
+        outputParam.Description = String.Format("Item at {{+{0}'}}", k)
       Next
 
     End Sub

@@ -31,8 +31,8 @@ Public Class Component_Weave_OBSOLETE
     pManager.AddGenericParameter("Stream 1", "1", "Input stream 1", GH_ParamAccess.list)
 
     ' Fix parameters {1,2} so they cannot be renamed
-    CType(pManager(1), IGH_ActiveObject).MutableNickName = False
-    CType(pManager(2), IGH_ActiveObject).MutableNickName = False
+    pManager(1).MutableNickName = False
+    pManager(2).MutableNickName = False
 
     CType(pManager(0), Param_Integer).SetPersistentData(0, 1)
 
@@ -250,7 +250,7 @@ Public Class Component_Weave_OBSOLETE
     param.Name = String.Format("Stream {0}", index - 1)
     param.Description = String.Format("Input stream {0}", index - 1)
     param.Access = GH_ParamAccess.list
-    CType(param, IGH_ActiveObject).MutableNickName = False
+    param.MutableNickName = False
   End Sub
 
   ' (proc.1) This method is used by the Grasshopper UI to create a new variable
