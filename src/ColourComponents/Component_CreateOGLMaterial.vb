@@ -29,17 +29,17 @@ Public Class Component_CreateOGLMaterial
     End Sub
 
     Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
-        Dim clrAmbo As Color = Color.Gray
-        Dim clrDiffuse As Color = Color.White
-        Dim clrSpecular As Color = Color.Black
+        Dim clrDiffuse As Color = Color.Gray
+        Dim clrSpecular As Color = Color.White
+        Dim clrEmission As Color = Color.Black
         Dim dblTransparency As Double = 0.0
         Dim intShine As Integer = 0
 
         ' Any missing input ends the solve with no output; the starting colour values are either
         ' overwritten here or never used.
-        If Not DA.GetData(Of Color)(0, clrAmbo) Then Return
-        If Not DA.GetData(Of Color)(1, clrDiffuse) Then Return
-        If Not DA.GetData(Of Color)(2, clrSpecular) Then Return
+        If Not DA.GetData(Of Color)(0, clrDiffuse) Then Return
+        If Not DA.GetData(Of Color)(1, clrSpecular) Then Return
+        If Not DA.GetData(Of Color)(2, clrEmission) Then Return
         If Not DA.GetData(Of Double)(3, dblTransparency) Then Return
         If Not DA.GetData(Of Integer)(4, intShine) Then Return
 
@@ -50,10 +50,9 @@ Public Class Component_CreateOGLMaterial
         If (dblShine < 0) Then dblShine = 0.0
         If (dblShine > 1) Then dblShine = 1.0
 
-        ' The variable names do not match the channels. The arguments run diffuse, specular,
-        ' ambient, emission, so Kd, Ks and Ke land in diffuse, specular and emission, with ambient
-        ' fixed to black.
-        Dim dm As New Rhino.Display.DisplayMaterial(clrAmbo, clrDiffuse, Color.Black, clrSpecular, dblShine, dblTransparency)
+        ' The arguments run diffuse, specular, ambient, emission, so Kd, Ks and Ke land in
+        ' diffuse, specular and emission, with ambient fixed to black.
+        Dim dm As New Rhino.Display.DisplayMaterial(clrDiffuse, clrSpecular, Color.Black, clrEmission, dblShine, dblTransparency)
 
         Dim ghm As New GH_Material(dm)
         DA.SetData(0, ghm)

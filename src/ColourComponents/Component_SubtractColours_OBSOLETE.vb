@@ -19,21 +19,21 @@ Public Class Component_SubtractColours_OBSOLETE
     End Sub
 
     Protected Overrides Sub SolveInstance(ByVal DA As Grasshopper.Kernel.IGH_DataAccess)
-        Dim dClourA As Grasshopper.Kernel.Types.GH_Colour = Nothing
-        Dim dClourB As Grasshopper.Kernel.Types.GH_Colour = Nothing
+        Dim colourA As Grasshopper.Kernel.Types.GH_Colour = Nothing
+        Dim colourB As Grasshopper.Kernel.Types.GH_Colour = Nothing
 
-        If Not DA.GetData(0, dClourA) Then Return
-        If Not DA.GetData(1, dClourB) Then Return
+        If Not DA.GetData(0, colourA) Then Return
+        If Not DA.GetData(1, colourB) Then Return
 
-        Dim aA As Integer = dClourA.Value.A
-        Dim rA As Integer = dClourA.Value.R
-        Dim gA As Integer = dClourA.Value.G
-        Dim bA As Integer = dClourA.Value.B
+        Dim aA As Integer = colourA.Value.A
+        Dim rA As Integer = colourA.Value.R
+        Dim gA As Integer = colourA.Value.G
+        Dim bA As Integer = colourA.Value.B
 
-        Dim aB As Integer = dClourB.Value.A
-        Dim rB As Integer = dClourB.Value.R
-        Dim gB As Integer = dClourB.Value.G
-        Dim bB As Integer = dClourB.Value.B
+        Dim aB As Integer = colourB.Value.A
+        Dim rB As Integer = colourB.Value.R
+        Dim gB As Integer = colourB.Value.G
+        Dim bB As Integer = colourB.Value.B
 
         ' Differences are not clamped here and range from -255 to 255: 100 - 200 gives -100. They
         ' go to ColourFromARGB as integers.
