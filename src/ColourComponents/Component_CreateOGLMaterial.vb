@@ -24,8 +24,7 @@ Public Class Component_CreateOGLMaterial
     End Sub
 
     Protected Overrides Sub RegisterOutputParams(ByVal pManager As GH_Component.GH_OutputParamManager)
-        Dim m As New Param_OGLShader
-        pManager.AddParameter(m, "Material", "M", "Resulting material", GH_ParamAccess.item)
+        pManager.AddParameter(New Param_OGLShader, "Material", "M", "Resulting material", GH_ParamAccess.item)
     End Sub
 
     Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
@@ -54,8 +53,7 @@ Public Class Component_CreateOGLMaterial
         ' diffuse, specular and emission, with ambient fixed to black.
         Dim dm As New Rhino.Display.DisplayMaterial(clrDiffuse, clrSpecular, Color.Black, clrEmission, dblShine, dblTransparency)
 
-        Dim ghm As New GH_Material(dm)
-        DA.SetData(0, ghm)
+        DA.SetData(0, New GH_Material(dm))
     End Sub
 
     Public Overrides ReadOnly Property Exposure() As GH_Exposure
