@@ -48,11 +48,11 @@ Public MustInherit Class AbstractComplexFunction
     Protected Overrides Sub SolveInstance(ByVal DA As Grasshopper.Kernel.IGH_DataAccess)
         ' A missing or invalid input ends the solve before PerformOperation is called. The output
         ' then stays empty, and overrides never receive invalid values.
-        Dim valA As New Complex
-        If Not DA.GetData(0, valA) Then Return
-        If Not valA.IsValid Then Return
+        Dim valX As New Complex
+        If Not DA.GetData(0, valX) Then Return
+        If Not valX.IsValid Then Return
 
-        Dim result As Complex = Me.PerformOperation(valA)
+        Dim result As Complex = Me.PerformOperation(valX)
         DA.SetData(0, result)
     End Sub
 
