@@ -26,18 +26,18 @@ Public Class Component_Construct2DInterval
   End Sub
   '****************************************************************************************
   Protected Overrides Sub SolveInstance(DA As IGH_DataAccess)
-    Dim src1 As GH_Interval = Nothing
+    Dim domainU As GH_Interval = Nothing
     ' If either input has no data, the solution ends with no output.
-    If Not DA.GetData(0, src1) Then Return
-    Dim src2 As GH_Interval = Nothing
-    If Not DA.GetData(1, src2) Then Return
+    If Not DA.GetData(0, domainU) Then Return
+    Dim domainV As GH_Interval = Nothing
+    If Not DA.GetData(1, domainV) Then Return
 
     ' If either interval is invalid, no domain is output at all rather than a half-built one.
-    If Not src1.IsValid Then Return
-    If Not src2.IsValid Then Return
+    If Not domainU.IsValid Then Return
+    If Not domainV.IsValid Then Return
 
     ' Input 0 becomes U and input 1 becomes V, so swapping the wires transposes the domain.
-    Dim domain = New UVInterval(src1.Value, src2.Value)
+    Dim domain = New UVInterval(domainU.Value, domainV.Value)
     DA.SetData(0, domain)
   End Sub
   '****************************************************************************************

@@ -44,9 +44,9 @@ Namespace DomainComponents
 
     Protected Overrides Sub SolveInstance(ByVal DA As Grasshopper.Kernel.IGH_DataAccess)
       Dim L As List(Of Double) = New List(Of Double)
-      Dim absolute As Boolean = True
+      Dim additive As Boolean = True
       If Not DA.GetDataList(Of Double)(0, L) Then Return
-      If Not DA.GetData(Of Boolean)(1, absolute) Then Return
+      If Not DA.GetData(Of Boolean)(1, additive) Then Return
 
       ' Weed out rubbish
       If L.Count = 0 Then Return
@@ -61,7 +61,7 @@ Namespace DomainComponents
         ' With Additive on, each later number is a step length: {0, 0.5, 1, 1.5, 2} gives 0 to
         ' 0.5, 0.5 to 1.5, 1.5 to 3 and 3 to 5. With it off, the numbers are the ends themselves:
         ' 0 to 0.5, 0.5 to 1, 1 to 1.5 and 1.5 to 2.
-        If absolute Then
+        If additive Then
           b = a + L(i)
         Else
           b = L(i)
