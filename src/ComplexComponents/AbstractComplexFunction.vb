@@ -52,8 +52,7 @@ Public MustInherit Class AbstractComplexFunction
         If Not DA.GetData(0, valX) Then Return
         If Not valX.IsValid Then Return
 
-        Dim result As Complex = Me.PerformOperation(valX)
-        DA.SetData(0, result)
+        DA.SetData(0, Me.PerformOperation(valX))
     End Sub
 
 #End Region '/Methods

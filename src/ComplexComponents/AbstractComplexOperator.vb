@@ -59,8 +59,7 @@ Public MustInherit Class AbstractComplexOperator
         If Not valA.IsValid Then Return
         If Not valB.IsValid Then Return
 
-        Dim result As Complex = Me.PerformOperation(valA, valB)
-        DA.SetData(0, result)
+        DA.SetData(0, Me.PerformOperation(valA, valB))
     End Sub
 
 #End Region '/Methods
