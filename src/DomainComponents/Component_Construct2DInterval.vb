@@ -37,8 +37,7 @@ Public Class Component_Construct2DInterval
     If Not domainV.IsValid Then Return
 
     ' Input 0 becomes U and input 1 becomes V, so swapping the wires transposes the domain.
-    Dim domain = New UVInterval(domainU.Value, domainV.Value)
-    DA.SetData(0, domain)
+    DA.SetData(0, New UVInterval(domainU.Value, domainV.Value))
   End Sub
   '****************************************************************************************
   Public Overrides ReadOnly Property Exposure As GH_Exposure

@@ -50,8 +50,7 @@ Public Class Component_Construct2DInterval_Numeric
     ' produce an interval running from 5 down to 2.
     Dim uu = New Interval(minU.Value, maxU.Value)
     Dim vv = New Interval(minV.Value, maxV.Value)
-    Dim domain = New UVInterval(uu, vv)
-    DA.SetData(0, domain)
+    DA.SetData(0, New UVInterval(uu, vv))
   End Sub
   '****************************************************************************************
   Public Overrides ReadOnly Property Exposure As GH_Exposure

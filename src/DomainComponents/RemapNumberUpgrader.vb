@@ -38,8 +38,7 @@ Public Class RemapNumberUpgrader
 
     ' The new output is registered after all existing outputs, so it becomes the last output and
     ' the indices of the earlier outputs stay unchanged.
-    Dim par = New Param_Number With {.Name = "Clipped", .NickName = "C", .Description = "Remapped and clipped number", .Access = GH_ParamAccess.item}
-    new_obj.Params.RegisterOutputParam(par)
+    new_obj.Params.RegisterOutputParam(New Param_Number With {.Name = "Clipped", .NickName = "C", .Description = "Remapped and clipped number", .Access = GH_ParamAccess.item})
 
     Return new_obj
   End Function
