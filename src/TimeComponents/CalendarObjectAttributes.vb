@@ -59,11 +59,9 @@ Namespace TimeComponents
         Return m_yearOffset
       End Get
       Set(value As Decimal)
-        ' The limits are literals equal to MinimumYear and MaximumYear, so keep them in step with
-        ' those constants. Clamping here also covers dragging, animation and values read from
-        ' file.
-        If (value < 1) Then value = 1
-        If (value > 6000) Then value = 6000
+        ' Clamping here also covers dragging, animation and values read from file.
+        If (value < MinimumYear) Then value = MinimumYear
+        If (value > MaximumYear) Then value = MaximumYear
         m_yearOffset = value
       End Set
     End Property
@@ -73,8 +71,8 @@ Namespace TimeComponents
         Return m_monthOffset
       End Get
       Set(value As Decimal)
-        If (value < 1) Then value = 1
-        If (value > 12) Then value = 12
+        If (value < MinimumMonth) Then value = MinimumMonth
+        If (value > MaximumMonth) Then value = MaximumMonth
         m_monthOffset = value
       End Set
     End Property
@@ -250,11 +248,11 @@ Namespace TimeComponents
       ' reticle, so frames off the left are skipped and the loop stops at the first frame past the
       ' right edge.
       Dim startYear = Convert.ToInt32(Math.Round(Me.YearParameter)) - 10
-      startYear = Math.Max(startYear, 1)
+      startYear = Math.Max(startYear, MinimumYear)
 
       Dim rec = New List(Of DateBox)
       For year As Integer = startYear To startYear + 100
-        If (year < 1) Then Continue For
+        If (year < MinimumYear) Then Continue For
         If (year > MaximumYear) Then Exit For
 
         Dim rect = YearFrame(year)
@@ -275,7 +273,7 @@ Namespace TimeComponents
       Dim reticle = MonthReticle
 
       Dim rec = New List(Of DateBox)
-      For month As Integer = 1 To 12
+      For month As Integer = MinimumMonth To MaximumMonth
 
         Dim rect = MonthFrame(month)
         If (rect.Right < stripBounds.Left) Then Continue For
