@@ -660,7 +660,7 @@ Namespace TimeComponents
         ypos.Add(positions(35).Bounds.Bottom)
 
         Dim bPen = New Pen(Color.FromArgb(30, Color.Black))
-        Dim wPen = New Pen(Color.FromArgb(ReticleWidth, Color.White))
+        Dim wPen = New Pen(Color.FromArgb(40, Color.White))
 
         For i = 0 To ypos.Count - 2
           ' White lines shifted 1 px are drawn before the dark lines, giving each dark line a
