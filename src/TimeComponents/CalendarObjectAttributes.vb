@@ -23,8 +23,8 @@ Namespace TimeComponents
     ''' Fractional display positions: the integer part is the value under the reticle, and the
     ''' fraction is how far the strip has scrolled towards the next value.
     ''' </summary>
-    Dim m_yearOffset As Decimal
-    Dim m_monthOffset As Decimal
+    Dim m_displayYear As Decimal
+    Dim m_displayMonth As Decimal
 
     Const DayWidth As Integer = 28
     Const DayHeight As Integer = 28
@@ -56,24 +56,24 @@ Namespace TimeComponents
 
     Private Property YearParameter As Decimal
       Get
-        Return m_yearOffset
+        Return m_displayYear
       End Get
       Set(value As Decimal)
         ' Clamping here also covers dragging, animation and values read from file.
         If (value < MinimumYear) Then value = MinimumYear
         If (value > MaximumYear) Then value = MaximumYear
-        m_yearOffset = value
+        m_displayYear = value
       End Set
     End Property
 
     Private Property MonthParameter As Decimal
       Get
-        Return m_monthOffset
+        Return m_displayMonth
       End Get
       Set(value As Decimal)
         If (value < MinimumMonth) Then value = MinimumMonth
         If (value > MaximumMonth) Then value = MaximumMonth
-        m_monthOffset = value
+        m_displayMonth = value
       End Set
     End Property
 
@@ -196,7 +196,7 @@ Namespace TimeComponents
     End Function
 
     Private Function DayGrid(year As Integer, month As Integer, gridBounds As RectangleF) As List(Of DateBox)
-      Dim rec = New List(Of DateBox)
+      Dim boxes = New List(Of DateBox)
 
       Dim dt = New Date(year, month, 1)
       Dim dow = dt.DayOfWeek
@@ -230,13 +230,13 @@ Namespace TimeComponents
           Dim box = New DateBox()
           box.Bounds = New RectangleF(x, y, w, h)
           box.Date = date_
-          rec.Add(box)
+          boxes.Add(box)
 
           currentDay += 1
         Next
       Next
 
-      Return rec
+      Return boxes
     End Function
 
 
@@ -250,7 +250,7 @@ Namespace TimeComponents
       Dim startYear = Convert.ToInt32(Math.Round(Me.YearParameter)) - 10
       startYear = Math.Max(startYear, MinimumYear)
 
-      Dim rec = New List(Of DateBox)
+      Dim boxes = New List(Of DateBox)
       For year As Integer = startYear To startYear + 100
         If (year < MinimumYear) Then Continue For
         If (year > MaximumYear) Then Exit For
@@ -262,17 +262,17 @@ Namespace TimeComponents
         Dim box = New DateBox()
         box.Bounds = rect
         box.Date = GH_Convert.CreatePureDate(New Date(year, 1, 1))
-        rec.Add(box)
+        boxes.Add(box)
       Next
 
-      Return rec
+      Return boxes
     End Function
 
     Private Function MonthStrip() As List(Of DateBox)
       Dim stripBounds = Me.MonthBounds
       Dim reticle = MonthReticle
 
-      Dim rec = New List(Of DateBox)
+      Dim boxes = New List(Of DateBox)
       For month As Integer = MinimumMonth To MaximumMonth
 
         Dim rect = MonthFrame(month)
@@ -283,10 +283,10 @@ Namespace TimeComponents
         box.Bounds = rect
         ' Year 1 only carries the month. Nothing reads the year of these boxes.
         box.Date = GH_Convert.CreatePureDate(New Date(1, month, 1))
-        rec.Add(box)
+        boxes.Add(box)
       Next
 
-      Return rec
+      Return boxes
     End Function
 
 
