@@ -242,7 +242,6 @@ Namespace TimeComponents
 
     Private Function YearStrip() As List(Of DateBox)
       Dim stripBounds = Me.YearBounds
-      Dim reticle = YearReticle
 
       ' Starts 10 years back and clamps to year 1. Only about 2.5 frames fit on each side of the
       ' reticle, so frames off the left are skipped and the loop stops at the first frame past the
@@ -270,7 +269,6 @@ Namespace TimeComponents
 
     Private Function MonthStrip() As List(Of DateBox)
       Dim stripBounds = Me.MonthBounds
-      Dim reticle = MonthReticle
 
       Dim boxes = New List(Of DateBox)
       For month As Integer = MinimumMonth To MaximumMonth
@@ -568,8 +566,6 @@ Namespace TimeComponents
     End Sub
 
     Private Sub RenderDayGrid(canvas As GH_Canvas, graphics As Graphics, gridBounds As RectangleF, year As Integer, month As Integer)
-
-      Dim gridRect = GH_Convert.ToRectangle(gridBounds)
 
       Dim positions = DayGrid(year, month, gridBounds)
 
