@@ -64,14 +64,13 @@ Namespace TimeComponents
         Dim newValue As Long = 0L
 
         ' TimeSpan ticks are 100 ns, so there are 1e7 ticks per second, 6e8 per minute and 3.6e10
-        ' per hour. mph, mpm and mps are the hours, minutes or seconds covered by one full turn of
-        ' that hand.
-        Dim tpm_s As Double = 1.0E+7
-        Dim tpm_m As Double = tpm_s * 60.0
-        Dim tpm_h As Double = tpm_m * 60.0
-        Dim mph As Double = 12.0
-        Dim mps As Double = 60.0
-        Dim mpm As Double = 60.0
+        ' per hour. One full turn of a hand covers 12 hours, 60 minutes or 60 seconds.
+        Dim ticksPerSecond As Double = 1.0E+7
+        Dim ticksPerMinute As Double = ticksPerSecond * 60.0
+        Dim ticksPerHour As Double = ticksPerMinute * 60.0
+        Dim hoursPerTurn As Double = 12.0
+        Dim secondsPerTurn As Double = 60.0
+        Dim minutesPerTurn As Double = 60.0
 
         ' Turns are converted to ticks by the time one revolution of the dragged hand covers. For
         ' example, a quarter turn of the minute hand is 0.25 * 60 * 6e8 = 9e9 ticks, which is 15
@@ -79,11 +78,11 @@ Namespace TimeComponents
         Dim totalTurns As Double = m_tuningData.TotalTurns
         Select Case m_currentHand
           Case ClockHand.Hour
-            newValue = Convert.ToInt64(totalTurns * mph * tpm_h)
+            newValue = Convert.ToInt64(totalTurns * hoursPerTurn * ticksPerHour)
           Case ClockHand.Minute
-            newValue = Convert.ToInt64(totalTurns * mpm * tpm_m)
+            newValue = Convert.ToInt64(totalTurns * minutesPerTurn * ticksPerMinute)
           Case ClockHand.Second
-            newValue = Convert.ToInt64(totalTurns * mps * tpm_s)
+            newValue = Convert.ToInt64(totalTurns * secondsPerTurn * ticksPerSecond)
         End Select
 
         ' The offset is always applied to the value from the start of the drag, so frames never
@@ -91,7 +90,7 @@ Namespace TimeComponents
         ' ticks, which it rejects.
         newValue = Math.Max(0L, initialValue + newValue)
 
-        Dim lowTime As New DateTime(initialValue)
+        Dim startTime As New DateTime(initialValue)
         Dim newTime As New DateTime(newValue)
 
         ' The result is rebuilt on day 1, so a drag past midnight wraps to the time of day. Hour
@@ -101,7 +100,7 @@ Namespace TimeComponents
           Case ClockHand.Hour, ClockHand.Minute
             ' For example, turning the hour hand half a turn from 10:15:30 adds 6 hours and gives
             ' 16:15:30.
-            newTime = New DateTime(1, 1, 1, newTime.Hour, newTime.Minute, lowTime.Second)
+            newTime = New DateTime(1, 1, 1, newTime.Hour, newTime.Minute, startTime.Second)
           Case ClockHand.Second
             newTime = New DateTime(1, 1, 1, newTime.Hour, newTime.Minute, newTime.Second)
         End Select
@@ -410,7 +409,7 @@ Namespace TimeComponents
       ' The halved fade value is the tick alpha. At zero no ticks are drawn.
       facetick = facetick \ 2
       If facetick > 0 Then
-        Dim LongPen As New Pen(Color.FromArgb(facetick, pal.Edge), 1.5F)
+        Dim MinuteTickPen As New Pen(Color.FromArgb(facetick, pal.Edge), 1.5F)
         Dim Ra As Double = ClockFaceRadius - 5
         Dim Ri As Double = Ra - 4
         Dim i As Integer
@@ -425,14 +424,14 @@ Namespace TimeComponents
             Dim xi As Double = Pivot.X + Ri * sinA
             Dim ya As Double = Pivot.Y + Ra * cosA
             Dim yi As Double = Pivot.Y + Ri * cosA
-            graphics.DrawLine(LongPen, Convert.ToSingle(xa), Convert.ToSingle(ya), Convert.ToSingle(xi), Convert.ToSingle(yi))
+            graphics.DrawLine(MinuteTickPen, Convert.ToSingle(xa), Convert.ToSingle(ya), Convert.ToSingle(xi), Convert.ToSingle(yi))
           End If
         Next
-        LongPen.Dispose()
+        MinuteTickPen.Dispose()
       End If
 
       If facetick > 0 Then
-        Dim ShortPen As New Pen(Color.FromArgb(facetick, pal.Edge), 2.5F)
+        Dim HourTickPen As New Pen(Color.FromArgb(facetick, pal.Edge), 2.5F)
         Dim Ra As Double = ClockFaceRadius - 5
         Dim Ri As Double = Ra - 10
         Dim i As Integer
@@ -444,9 +443,9 @@ Namespace TimeComponents
           Dim xi As Double = Pivot.X + Ri * sinA
           Dim ya As Double = Pivot.Y + Ra * cosA
           Dim yi As Double = Pivot.Y + Ri * cosA
-          graphics.DrawLine(ShortPen, Convert.ToSingle(xa), Convert.ToSingle(ya), Convert.ToSingle(xi), Convert.ToSingle(yi))
+          graphics.DrawLine(HourTickPen, Convert.ToSingle(xa), Convert.ToSingle(ya), Convert.ToSingle(xi), Convert.ToSingle(yi))
         Next
-        ShortPen.Dispose()
+        HourTickPen.Dispose()
       End If
 
     End Sub
