@@ -74,8 +74,7 @@ Public Class Component_CreateSmoothTime
             Return
         End If
 
-        Dim resultPure As New DateTime(totTicks)
-        Dim result As DateTime = GH_Convert.CreatePureTime(resultPure)
+        Dim result As DateTime = GH_Convert.CreatePureTime(New DateTime(totTicks))
         DA.SetData(0, result)
     End Sub
 #End Region
