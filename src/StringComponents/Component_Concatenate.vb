@@ -49,14 +49,14 @@ Namespace StringComponents
     End Sub
 
     Protected Overrides Sub SolveInstance(ByVal DA As IGH_DataAccess)
-      Dim s As String = Nothing
-      Dim a As String = Nothing
+      Dim start As String = Nothing
+      Dim ending As String = Nothing
 
-      If Not DA.GetData(0, s) Then Return
-      If Not DA.GetData(1, a) Then Return
+      If Not DA.GetData(0, start) Then Return
+      If Not DA.GetData(1, ending) Then Return
 
       ' Both inputs are required, so if either is missing the component outputs nothing.
-      DA.SetData(0, String.Format("{0}{1}", s, a))
+      DA.SetData(0, String.Format("{0}{1}", start, ending))
     End Sub
   End Class
 
@@ -130,11 +130,11 @@ Namespace StringComponents
       If m_join.Length = 0 Then
         Me.Message = Nothing
       Else
-        Dim temp As String = m_join
+        Dim label As String = m_join
         ' Long separators are shortened for the label, so "abcdefghij" (10 characters) shows as
         ' "abcd…ghij".
-        If m_join.Length > 8 Then temp = m_join.Substring(0, 4) & "…" & m_join.Substring(m_join.Length - 4)
-        Me.Message = """" & temp & """"
+        If m_join.Length > 8 Then label = m_join.Substring(0, 4) & "…" & m_join.Substring(m_join.Length - 4)
+        Me.Message = """" & label & """"
       End If
     End Sub
 
@@ -156,12 +156,12 @@ Namespace StringComponents
       Dim menu_textbox As ToolStripTextBox = _
         Menu_AppendTextItem(menu_item.DropDown, _
                       m_join, _
-                      AddressOf Menu_SegmentKeydown, _
+                      AddressOf Menu_SeparatorKeyDown, _
                       Nothing, _
                       True)
       menu_textbox.ToolTipText = "This text will be inserted in between the fragments"
     End Sub
-    Private Sub Menu_SegmentKeydown(ByVal sender As GH_MenuTextBox, ByVal e As KeyEventArgs)
+    Private Sub Menu_SeparatorKeyDown(ByVal sender As GH_MenuTextBox, ByVal e As KeyEventArgs)
       ' Unchanged text returns early, so no empty undo record or recompute is made.
       If sender.Text = m_join Then Return
 

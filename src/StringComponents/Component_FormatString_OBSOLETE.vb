@@ -71,11 +71,11 @@ Namespace StringComponents
           data.Add(Nothing)
         Else
           ' ScriptVariable hands String.Format a plain value rather than the data wrapper.
-          Dim ov As Object = goo.ScriptVariable()
-          If ov IsNot Nothing Then
-            data.Add(ov)
+          Dim value As Object = goo.ScriptVariable()
+          If value IsNot Nothing Then
+            data.Add(value)
           Else
-            data.Add(ov)
+            data.Add(value)
           End If
         End If
       Next

@@ -56,7 +56,7 @@ Public Class Component_FormatText
         If Not DA.GetData(0, format) Then Return
         If Not DA.GetData(1, culture) Then Return
 
-        Dim temp As New List(Of Object)
+        Dim values As New List(Of Object)
         ' An input that yields no data adds a null, so each later value keeps its slot in the
         ' argument array.
         For i As Integer = 2 To Params.Input.Count - 1
@@ -64,19 +64,19 @@ Public Class Component_FormatText
             Dim goo As IGH_Goo = Nothing
             If DA.GetData(i, goo) Then
                 If goo Is Nothing Then
-                    temp.Add(Nothing)
+                    values.Add(Nothing)
                 Else
                     ' ScriptVariable passes on the underlying value rather than the wrapper, so
                     ' format specifiers such as {0:F2} apply to it.
-                    Dim x = goo.ScriptVariable
-                    If x IsNot Nothing Then
-                        temp.Add(x)
+                    Dim value = goo.ScriptVariable
+                    If value IsNot Nothing Then
+                        values.Add(value)
                     Else
-                        temp.Add(x)
+                        values.Add(value)
                     End If
                 End If
             Else
-                temp.Add(Nothing)
+                values.Add(Nothing)
             End If
 
         Next
@@ -84,7 +84,7 @@ Public Class Component_FormatText
         ' String.Format throws when the format is malformed or a tag index exceeds the number of
         ' supplied values. The message is reported as a runtime error and no output is set.
         Try
-            Dim text = String.Format(culture, format, temp.ToArray)
+            Dim text = String.Format(culture, format, values.ToArray)
             DA.SetData(0, text)
         Catch ex As Exception
             AddRuntimeMessage(GH_RuntimeMessageLevel.Error, ex.Message)

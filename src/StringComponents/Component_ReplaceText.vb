@@ -79,18 +79,18 @@ Public Class Component_ReplaceText
         ' A missing replacement removes every occurrence of the fragment.
         If replace Is Nothing Then replace = String.Empty
 
-        Dim l As Integer = text.Length
+        Dim length As Integer = text.Length
 
         ' Change is detected by length alone. For text "aaab", find "ab" and replace "b", the
         ' passes give "aab", "ab" and "b", and the fourth pass keeps length 1 and stops. A
         ' replacement of the same length as the fragment always ends after one pass.
         While True
             text = text.Replace(find, replace)
-            Dim m As Integer = text.Length
-            If l = m Then
+            Dim newLength As Integer = text.Length
+            If length = newLength Then
                 Exit While
             Else
-                l = m
+                length = newLength
             End If
             ' This check comes after the length test, so the non-recursive mode still performs
             ' exactly one pass. A replacement that holds the fragment brings it back on every pass,

@@ -54,19 +54,19 @@ Namespace StringComponents
 
       'process
       Dim chars As New List(Of String)
-      Dim hash As New List(Of Integer)
+      Dim codes As New List(Of Integer)
       ' Iterates UTF-16 code units, so a character outside the Basic Multilingual Plane gives two
       ' entries, one per surrogate half.
       For Each c As Char In text
         chars.Add(c)
         ' AscW returns the code unit value, for example 65 for "A".
-        hash.Add(AscW(c))
+        codes.Add(AscW(c))
       Next
 
 
       'output
       DA.SetDataList(0, chars)
-      DA.SetDataList(1, hash)
+      DA.SetDataList(1, codes)
     End Sub
   End Class
 End Namespace
