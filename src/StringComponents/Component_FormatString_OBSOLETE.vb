@@ -84,8 +84,7 @@ Namespace StringComponents
       Try
         ' Format errors, such as "{1}" with only one value, become a runtime error message instead
         ' of an exception.
-        Dim result As String = String.Format(format, data.ToArray())
-        DA.SetData(0, result)
+        DA.SetData(0, String.Format(format, data.ToArray()))
       Catch ex As Exception
         AddRuntimeMessage(GH_RuntimeMessageLevel.Error, ex.Message)
       End Try

@@ -84,8 +84,7 @@ Public Class Component_FormatText
         ' String.Format throws when the format is malformed or a tag index exceeds the number of
         ' supplied values. The message is reported as a runtime error and no output is set.
         Try
-            Dim text = String.Format(culture, format, values.ToArray)
-            DA.SetData(0, text)
+            DA.SetData(0, String.Format(culture, format, values.ToArray))
         Catch ex As Exception
             AddRuntimeMessage(GH_RuntimeMessageLevel.Error, ex.Message)
         End Try

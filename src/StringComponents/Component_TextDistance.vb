@@ -84,8 +84,7 @@ Public Class Component_TextDistance
                 txt_A = txt_A.ToUpperInvariant
                 txt_B = txt_B.ToUpperInvariant
             End If
-            Dim d As Integer = GH_StringMatcher.LevenshteinDistance(txt_A, txt_B)
-            DA.SetData(0, d)
+            DA.SetData(0, GH_StringMatcher.LevenshteinDistance(txt_A, txt_B))
             Exit Sub
         End If
     End Sub

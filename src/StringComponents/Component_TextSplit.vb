@@ -53,8 +53,7 @@ Namespace StringComponents
 
       ' Each character of sep is its own separator, and None keeps empty fragments, so "a,,b"
       ' split on "," gives "a", "", "b".
-      Dim temp() As String = text.Split(sep.ToCharArray(), StringSplitOptions.None)
-      DA.SetDataList(0, temp)
+      DA.SetDataList(0, text.Split(sep.ToCharArray(), StringSplitOptions.None))
     End Sub
   End Class
 End Namespace
