@@ -164,7 +164,7 @@ Public Class Component_Entwine
             Params.Input(i).Description = "Data to entwine"
             ' Optional, so an empty input does not block the solve.
             Params.Input(i).Optional = True
-            CType(Params.Input(i), IGH_ActiveObject).MutableNickName = False
+            Params.Input(i).MutableNickName = False
             Params.Input(i).Access = GH_ParamAccess.tree
         Next
 

@@ -29,8 +29,8 @@ Public Class Component_MergeN
         ' can never be removed.
         pManager.AddGenericParameter("Stream 0", "0", "Input stream #1", GH_ParamAccess.tree)
         pManager.AddGenericParameter("Stream 1", "1", "Input stream #2", GH_ParamAccess.tree)
-        CType(pManager.Param(0), IGH_ActiveObject).MutableNickName = False
-        CType(pManager.Param(1), IGH_ActiveObject).MutableNickName = False
+        pManager.Param(0).MutableNickName = False
+        pManager.Param(1).MutableNickName = False
 
         ' Optional, so an unconnected stream does not stop the component from solving.
         pManager.Param(0).Optional = True
@@ -126,7 +126,7 @@ Public Class Component_MergeN
         param.NickName = String.Format("{0}", index)
         param.Name = String.Format("Stream {0}", index)
         param.Description = String.Format("Input stream #{0}", index)
-        CType(param, IGH_ActiveObject).MutableNickName = False
+        param.MutableNickName = False
         param.Optional = True
         param.Access = GH_ParamAccess.tree
     End Sub

@@ -140,7 +140,7 @@ Public Class Component_MergeVariable
             Params.Input(i).NickName = String.Format("D{0}", i + 1)
             Params.Input(i).Description = String.Format("Data stream {0}", i + 1)
             Params.Input(i).Optional = True
-            CType(Params.Input(i), IGH_ActiveObject).MutableNickName = False
+            Params.Input(i).MutableNickName = False
             Params.Input(i).Access = GH_ParamAccess.tree
         Next
     End Sub
