@@ -97,25 +97,25 @@ Public Class Component_Entwine
 
         If (Me.FlattenInputs) Then
             For i As Integer = 0 To Params.Input.Count - 1
-                Dim branch As GH_Structure(Of IGH_Goo) = Nothing
-                If DA.GetDataTree(i, branch) = True Then
+                Dim tree As GH_Structure(Of IGH_Goo) = Nothing
+                If DA.GetDataTree(i, tree) = True Then
                     ' Flatten mode gives input i a single branch {0;i}. For example, three inputs
                     ' give {0;0}, {0;1} and {0;2}.
-                    result.AppendRange(branch.FlattenData(), New GH_Path(0, i))
+                    result.AppendRange(tree.FlattenData(), New GH_Path(0, i))
                 End If
             Next
         Else
             For i As Integer = 0 To Params.Input.Count - 1
-                Dim branch As GH_Structure(Of IGH_Goo) = Nothing
+                Dim tree As GH_Structure(Of IGH_Goo) = Nothing
                 ' Inputs that yield no tree add no branches.
-                If (Not DA.GetDataTree(i, branch)) Then Continue For
+                If (Not DA.GetDataTree(i, tree)) Then Continue For
 
-                For z As Integer = 0 To branch.PathCount - 1
-                    Dim path As GH_Path = branch.Paths(z)
+                For z As Integer = 0 To tree.PathCount - 1
+                    Dim path As GH_Path = tree.Paths(z)
                     ' Graft mode keeps the branches and puts the input index in front. Path {2;5}
                     ' from input 1 becomes {1;2;5}.
                     path = path.PrependElement(i)
-                    Dim data As List(Of IGH_Goo) = branch.Branches(z)
+                    Dim data As List(Of IGH_Goo) = tree.Branches(z)
                     result.AppendRange(data, path)
                 Next
             Next

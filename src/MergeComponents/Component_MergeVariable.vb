@@ -56,12 +56,12 @@ Public Class Component_MergeVariable
         Dim result As GH_Structure(Of IGH_Goo) = New GH_Structure(Of IGH_Goo)
 
         For i As Integer = 0 To Params.Input.Count - 1
-            Dim branch As GH_Structure(Of IGH_Goo) = Nothing
+            Dim tree As GH_Structure(Of IGH_Goo) = Nothing
 
             ' Inputs that yield no tree are skipped. The rest merge in index order, so
             ' lower-numbered inputs come first within a shared path.
-            If DA.GetDataTree(i, branch) = True Then
-                If (branch IsNot Nothing) Then result.MergeStructure(branch)
+            If DA.GetDataTree(i, tree) = True Then
+                If (tree IsNot Nothing) Then result.MergeStructure(tree)
             End If
         Next
 

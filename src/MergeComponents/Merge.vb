@@ -35,11 +35,11 @@ Public MustInherit Class Component_AbstractMerge
         Dim arrIn() As String = InputVariableNames
 
         If Not arrIn Is Nothing Then
-            Dim v As Integer = 0
+            Dim number As Integer = 0
 
             For Each k As String In arrIn
-                v += 1
-                pManager.AddGenericParameter(String.Format("Stream {0}", k), k, "Input stream #" & v, GH_ParamAccess.list)
+                number += 1
+                pManager.AddGenericParameter(String.Format("Stream {0}", k), k, "Input stream #" & number, GH_ParamAccess.list)
             Next
 
             ' Inputs are switched to tree access and made optional, so an unconnected stream does
@@ -65,15 +65,15 @@ Public MustInherit Class Component_AbstractMerge
         If DA.Iteration > 0 Then Return
         DA.DisableGapLogic()
 
-        Dim strIns As GH_Structure(Of IGH_Goo) = Params.Output(0).VolatileData
+        Dim strOut As GH_Structure(Of IGH_Goo) = Params.Output(0).VolatileData
         ' The output data is written directly, so it is cleared first. Otherwise data from the
         ' previous solution would remain.
-        strIns.Clear()
+        strOut.Clear()
 
         ' Streams are merged in input order, so A's data is added before B's.
         For i As Integer = 0 To Params.Input.Count - 1
             Dim strNext As GH_Structure(Of IGH_Goo) = Params.Input(i).VolatileData
-            strIns.MergeStructure(strNext)
+            strOut.MergeStructure(strNext)
         Next
     End Sub
 
