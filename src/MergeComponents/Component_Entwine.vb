@@ -115,8 +115,7 @@ Public Class Component_Entwine
                     ' Graft mode keeps the branches and puts the input index in front. Path {2;5}
                     ' from input 1 becomes {1;2;5}.
                     path = path.PrependElement(i)
-                    Dim data As List(Of IGH_Goo) = tree.Branches(z)
-                    result.AppendRange(data, path)
+                    result.AppendRange(tree.Branches(z), path)
                 Next
             Next
         End If

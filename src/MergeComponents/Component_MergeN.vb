@@ -69,8 +69,7 @@ Public Class Component_MergeN
         ' Streams merge in index order. Where two streams share a path, items from the
         ' lower-numbered stream come first. Empty streams add nothing.
         For i As Integer = 0 To Params.Input.Count - 1
-            Dim branch As GH_Structure(Of IGH_Goo) = Params.Input(i).VolatileData
-            res.MergeStructure(branch)
+            res.MergeStructure(Params.Input(i).VolatileData)
         Next
 
     End Sub

@@ -72,8 +72,7 @@ Public MustInherit Class Component_AbstractMerge
 
         ' Streams are merged in input order, so A's data is added before B's.
         For i As Integer = 0 To Params.Input.Count - 1
-            Dim strNext As GH_Structure(Of IGH_Goo) = Params.Input(i).VolatileData
-            strOut.MergeStructure(strNext)
+            strOut.MergeStructure(Params.Input(i).VolatileData)
         Next
     End Sub
 
