@@ -230,8 +230,6 @@ Namespace Rhino.Geometry
       Return New Point3d(a.X / f, a.Y / f, a.Z / f)
     End Operator
 
-
-
     Public Overrides Function ToString() As String
       Return String.Format(CultureInfo.InvariantCulture, "{{{0}, {1}, {2}}}", X, Y, Z)
     End Function
@@ -308,10 +306,6 @@ Namespace Rhino.Geometry
     Public Shared Operator /(a As Vector3d, f As Double) As Vector3d
       Return New Vector3d(a.X / f, a.Y / f, a.Z / f)
     End Operator
-
-
-
-
 
     Public Overrides Function ToString() As String
       Return String.Format(CultureInfo.InvariantCulture, "{{{0}, {1}, {2}}}", X, Y, Z)
